@@ -583,7 +583,7 @@ Partial Public Class FrmMain
     ''' TagSet reads a file from the startup folder and throws if that file is missing, so the
     ''' settings after it are skipped.
     ''' </summary>
-    Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         PathSet()
         TagSet()

@@ -124,7 +124,7 @@ Partial Public Class FrmMain
     ''' 1160 x 842 form gives a 1000 x 800 area, and in "22" each pane is 500 x 400, with
     ''' PictureBox3 at Left 646 and PictureBox5 at Top 403.
     ''' </summary>
-    Private Sub FrmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Images are not redrawn here. The existing bitmaps are stretched to the new pane size.
         Select Case gstrMode
             Case "11"

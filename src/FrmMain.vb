@@ -34,7 +34,7 @@ Partial Public Class FrmMain
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
 
     Private gintImageCnt As Integer                 '画面表示用ｶｳﾝﾀー
-    Private gstrPatZoku(,) As String                '病態有無格納
+    Private gstrPatZoku(1200, 200) As String        '病態有無格納
 
     Private gstrMode As String
 

@@ -300,87 +300,75 @@ Partial Public Class FrmMain
         '
         'PictureBox2
         '
-        Me.PictureBox2.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox2.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox2.Name = "PictureBox2"
         Me.PictureBox2.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox2.Visible = False
         '
         'PictureBox6
         '
-        Me.PictureBox6.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox6.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox6.Name = "PictureBox6"
         Me.PictureBox6.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox6.Visible = False
         '
         'PictureBox7
         '
-        Me.PictureBox7.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox7.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox7.Name = "PictureBox7"
         Me.PictureBox7.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox7.Visible = False
         '
         'PictureBox8
         '
-        Me.PictureBox8.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox8.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox8.Name = "PictureBox8"
         Me.PictureBox8.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox8.Visible = False
         '
         'PictureBox18
         '
-        Me.PictureBox18.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox18.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox18.Name = "PictureBox18"
         Me.PictureBox18.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox18.Visible = False
         '
         'PictureBox19
         '
-        Me.PictureBox19.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox19.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox19.Name = "PictureBox19"
         Me.PictureBox19.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox19.Visible = False
         '
         'PictureBox20
         '
-        Me.PictureBox20.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox20.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox20.Name = "PictureBox20"
         Me.PictureBox20.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox20.Visible = False
         '
         'PictureBox21
         '
-        Me.PictureBox21.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox21.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox21.Name = "PictureBox21"
         Me.PictureBox21.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox21.Visible = False
         '
         'PictureBox22
         '
-        Me.PictureBox22.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox22.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox22.Name = "PictureBox22"
         Me.PictureBox22.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox22.Visible = False
         '
         'PictureBox23
         '
-        Me.PictureBox23.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox23.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox23.Name = "PictureBox23"
         Me.PictureBox23.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox23.Visible = False
         '
         'PictureBox24
         '
-        Me.PictureBox24.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox24.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox24.Name = "PictureBox24"
         Me.PictureBox24.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox24.Visible = False
         '
         'PictureBox25
         '
-        Me.PictureBox25.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox25.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox25.Name = "PictureBox25"
         Me.PictureBox25.Size = New System.Drawing.Size(100, 100)
-        Me.PictureBox25.Visible = False
         '
         'PictureBox10
         '

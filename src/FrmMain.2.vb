@@ -56,7 +56,7 @@ Partial Public Class FrmMain
         strBMPFileName = pstrFileName
         strBMPFileName = strBMPFileName.Replace(".dcm", ".bmp")
         strBMPFileName = strBMPFileName.Replace(".DCM", ".bmp")
-        strBMPFileName = "C:\imgconv\bmpimage\" & strBMPFileName
+        strBMPFileName = "\toa\bmpimage\" & strBMPFileName
         Debug.Print("strBMPFileName=" & strBMPFileName)
 
         If GetRightString(strBMPFileName, 3) <> "bmp" Then GoTo EXIT_SUB

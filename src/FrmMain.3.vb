@@ -123,7 +123,7 @@ Partial Public Class FrmMain
                 .Image = Nothing
             End If
         End With
-        objDir = New DirectoryInfo("C:\toa\bmpimage\")
+        objDir = New DirectoryInfo("\toa\bmpimage\")
 
         For Each objFileInfo In objDir.GetFiles
             strExtension = objFileInfo.Extension
@@ -321,7 +321,7 @@ Partial Public Class FrmMain
                 Dim strFolder2 As String
                 Dim objDir As DirectoryInfo
                 '　Bmpフォルダを作成
-                strFolder2 = "C:\toa\bmpimage"
+                strFolder2 = "\toa\bmpimage"
                 System.IO.Directory.CreateDirectory(strFolder2 & "\")
 
                 strPathFile = ""
@@ -329,8 +329,8 @@ Partial Public Class FrmMain
 
                 ' When the drop comes from the working folder itself, its files are kept and not
                 ' copied onto themselves.
-                If strFolder <> "C:\toa\bmpimage\" Then
-                    DeleteFiles("C:\toa\bmpimage")
+                If strFolder <> "\toa\bmpimage\" Then
+                    DeleteFiles("\toa\bmpimage")
                 End If
 
 
@@ -370,8 +370,8 @@ Partial Public Class FrmMain
                                 lngBmpNo = lngBmpNo + 1
                                 gintImageCnt = gintImageCnt + 1
                             Case ".bmp", ".jpg", ".png", ".BMP", ".JPG", ".PNG"
-                                If strFolder <> "C:\toa\bmpimage\" Then
-                                    System.IO.File.Copy(objFileInfo2.FullName, "C:\toa\bmpimage\" & objFileInfo2.Name, True)
+                                If strFolder <> "\toa\bmpimage\" Then
+                                    System.IO.File.Copy(objFileInfo2.FullName, "\toa\bmpimage\" & objFileInfo2.Name, True)
                                 End If
                                 lngBmpNo = lngBmpNo + 1
 
@@ -398,7 +398,7 @@ Partial Public Class FrmMain
                 Dim j, intSEQ As Integer
                 intSEQ = 1
                 intTopNo = Val(TextBox1.Text & "")
-                objDir2 = New DirectoryInfo("C:\toa\bmpimage\")
+                objDir2 = New DirectoryInfo("\toa\bmpimage\")
 
                 For Each objFileInfo In objDir2.GetFiles
                     strExt = objFileInfo.Extension

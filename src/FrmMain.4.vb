@@ -61,7 +61,7 @@ Partial Public Class FrmMain
                 .Image = Nothing
             End If
         End With
-        dirinfo1 = New DirectoryInfo("C:\toa\bmpimage\")
+        dirinfo1 = New DirectoryInfo("\toa\bmpimage\")
         For Each fileinfo1 In dirinfo1.GetFiles()
             ' The match is case-sensitive. A file ending in ".Bmp" is skipped and takes no page
             ' number.
@@ -633,7 +633,7 @@ Partial Public Class FrmMain
 
     ' 画像を選択してフォルダーに保存するコマンド
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-        ' Copies every file in c:\toa\bmpimage\, whatever its extension, into a BMP subfolder of
+        ' Copies every file in \toa\bmpimage\, whatever its extension, into a BMP subfolder of
         ' the chosen folder, overwriting files of the same name. Cancel does nothing.
         Dim bunkiPath As String = ""
         Dim fbDlg As New System.Windows.Forms.FolderBrowserDialog
@@ -654,7 +654,7 @@ Partial Public Class FrmMain
             Directory.CreateDirectory(bunkiPath)
 
 
-            Dim strSPath As String = "c:\toa\bmpimage\"
+            Dim strSPath As String = "\toa\bmpimage\"
             Dim sinfoSfolder As New DirectoryInfo(strSPath)
             ' Throws DirectoryNotFoundException if the source folder is missing.
             For Each sinfofile In sinfoSfolder.GetFiles
@@ -782,7 +782,7 @@ Partial Public Class FrmMain
 
 
             ' The source is the temp folder that Button17 creates.
-            Dim strSPath As String = "c:\toa\tempimage\"
+            Dim strSPath As String = "\toa\tempimage\"
             Dim sinfoSfolder As New DirectoryInfo(strSPath)
             For Each sinfofile In sinfoSfolder.GetFiles
                 Dim tmpstr = bunkiPath + sinfofile.Name
@@ -795,7 +795,7 @@ Partial Public Class FrmMain
     Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
         ' The folder is created on every toggle, and CreateDirectory does nothing when it already
         ' exists.
-        Dim strSelimage As String = "C:\toa\tempimage"
+        Dim strSelimage As String = "\toa\tempimage"
         Directory.CreateDirectory(strSelimage & "\")
         If TabControl1.Visible = False Then
             TabControl1.Visible = True

@@ -259,7 +259,7 @@ Partial Public Class FrmMain
     ''' Work folder that CopyFilesTotempimage copies image files into.
     ''' </summary>
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
-        DeleteFiles("C:\meldaria\tempimage")
+        DeleteFiles("\toa\tempimage")
     End Sub
     Public Sub CopyFilesTotempimage(ByVal pstrPicNo As String)
 
@@ -286,7 +286,7 @@ Partial Public Class FrmMain
         If intCount <= 0 Then Exit Sub
 
         intIdx = 1
-        dirinfo = New System.IO.DirectoryInfo("C:\meldaria\bmpimage\")
+        dirinfo = New System.IO.DirectoryInfo("\toa\bmpimage\")
         ' Only the six listed extension spellings count. Other files and mixed-case extensions
         ' such as ".Jpg" do not advance intIdx. Positions follow the order GetFiles returns, which
         ' is not guaranteed to be sorted.
@@ -299,14 +299,14 @@ Partial Public Class FrmMain
                         ' second, and the counter keeps two copies made in the same second apart.
                         ' File.Copy throws if the target name already exists. At most one file
                         ' matches intCount, so each call copies at most one file.
-                        IO.File.Copy(fi.FullName, "C:\meldaria\tempimage\" & "SC" & gintSaveNo & Format(Now, "yyyy" & "MM" & "dd" & "HH" & "mm" & "ss") & strext)
+                        IO.File.Copy(fi.FullName, "\toa\tempimage\" & "SC" & gintSaveNo & Format(Now, "yyyy" & "MM" & "dd" & "HH" & "mm" & "ss") & strext)
                         gintSaveNo += 1
                     End If
                     intIdx = intIdx + 1
             End Select
         Next
         ' Shows the count of every file in the work folder after the copy, not just the images.
-        intLen = (IO.Directory.GetFiles("C:\meldaria\tempimage\")).Length
+        intLen = (IO.Directory.GetFiles("\toa\tempimage\")).Length
         TextBox6.Text = intLen
     End Sub
     Public Sub DrawSquerePrintImage(ByVal pstrPicNo As String)

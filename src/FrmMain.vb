@@ -202,7 +202,7 @@ Partial Public Class FrmMain
 
         ' Every import starts in single-image view.
         gstrMode = "11"
-        strDataPath = "C:\toa\bmpimage"
+        strDataPath = "\toa\bmpimage"
         ' This does nothing if the folder already exists.
         Directory.CreateDirectory(strDataPath & "\")
 
@@ -210,8 +210,8 @@ Partial Public Class FrmMain
 
         ' When the import folder is the working folder itself, its files are the source and must
         ' not be deleted.
-        If strIptPath = "C:\toa\bmpimage\" = False Then
-            Call DeleteFiles("C:\toa\bmpimage")
+        If strIptPath = "\toa\bmpimage\" = False Then
+            Call DeleteFiles("\toa\bmpimage")
         End If
 
         strFpath = strIptPath
@@ -253,10 +253,10 @@ Partial Public Class FrmMain
                     ' number converted.
                     gintImageCnt = gintImageCnt + 1
                 Case ".bmp", ".jpg", ".png", ".BMP", ".JPG", ".PNG"
-                    If strIptPath = "C:\toa\bmpimage\" = False Then
+                    If strIptPath = "\toa\bmpimage\" = False Then
                         ' The overwrite flag lets a file with the same name replace one left in
                         ' the working folder.
-                        File.Copy(fileinfo2.FullName, "C:\toa\bmpimage\" & fileinfo2.Name, True)
+                        File.Copy(fileinfo2.FullName, "\toa\bmpimage\" & fileinfo2.Name, True)
                     End If
                     intImgCnt = intImgCnt + 1
             End Select
@@ -292,7 +292,7 @@ Partial Public Class FrmMain
 
         ' Display reads the working folder, not the import folder. Files appear in the order
         ' GetFiles returns them.
-        objDir = New DirectoryInfo("C:\toa\bmpimage\")
+        objDir = New DirectoryInfo("\toa\bmpimage\")
         Dim objFileInfo() As FileInfo = objDir.GetFiles()
 
         For Each fileinfo As FileInfo In objFileInfo

@@ -241,7 +241,7 @@ Partial Public Class FrmMain
             Case ".jpg", ".JPG", ".bmp", ".BMP", ".png", ".PNG", ".dcm", ".DCM"
                 strTemp = files(0)
                 '格納フォルダ名を抽出
-                Dim intLast As String() = strTemp.Split("\")
+                Dim intLast As String() = strTemp.Split("\"c, "/"c)
                 ' Rebuilds the folder path without the file name and keeps the trailing backslash,
                 ' so it can be compared with the working folder string.
                 If intLast.GetLowerBound(0) < intLast.GetUpperBound(0) Then

@@ -79,7 +79,7 @@ Partial Public Class FrmMain
 
                 strStartDirPath = objOpenFileDialog.FileName
 
-                strDirPath = strStartDirPath.Split("\"c)
+                strDirPath = strStartDirPath.Split("\"c, "/"c)
 
                 ' Only the folder of the chosen file is used. Every part but the file name is
                 ' rejoined with a trailing backslash, so "D:\scan\a.dcm" gives "D:\scan\".

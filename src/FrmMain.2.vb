@@ -334,7 +334,7 @@ Partial Public Class FrmMain
         Next intTag
 
         If gintImageCnt <= 1200 Then
-            gstrPatZoku(gintImageCnt, 1) = strBMPFileName
+            gstrPatZoku(gintImageCnt, 1) = IO.Path.GetFullPath(strBMPFileName)
             gstrPatZoku(gintImageCnt, 2) = strInstance(1)
             gstrPatZoku(gintImageCnt, 3) = strInstance(2)
         End If

@@ -580,6 +580,16 @@ Partial Public Class FrmMain
     End Sub
 
     ''' <summary>
+    ''' Mono hands the wheel to the focused control and the form, never to a picture box as Windows
+    ''' does, so there a turn over a pane is passed on to the panes' wheel handler.
+    ''' </summary>
+    Private Sub FrmMain_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
+        If Environment.OSVersion.Platform = PlatformID.Unix AndAlso TypeOf GetChildAtPoint(PointToClient(MousePosition)) Is PictureBox Then
+            Call PictureBox1_MouseWheel(sender, e)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' TagSet reads a file from the startup folder and throws if that file is missing, so the
     ''' settings after it are skipped.
     ''' </summary>

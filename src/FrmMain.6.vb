@@ -252,7 +252,6 @@ Partial Public Class FrmMain
                 End If
         End Select
 
-        g.Dispose()
     End Sub
 
     ''' <summary>

@@ -1,0 +1,78 @@
+Public Class ConversionTests
+
+    Private Function Bmp(ByVal name As String) As String
+        Return Path.Combine(Ui.WorkFolder, name)
+    End Function
+
+    <Fact>
+    Public Sub Each_photometric_kind_converts_to_the_right_pixels()
+        Dim folder As String = Ui.NewFolder()
+        ' 16 bit: column x holds x * 16; rescale adds 100, then centre 600 and width 1000 apply.
+        Dim m16(64 * 64 * 2 - 1) As Byte
+        For i As Integer = 0 To 64 * 64 - 1
+            BitConverter.GetBytes(CUShort((i Mod 64) * 16)).CopyTo(m16, i * 2)
+        Next
+        Ui.Dicom(Path.Combine(folder, "m16.dcm"), 64, 64, "MONOCHROME2", 16, m16, window:={"600", "1000", "100", "1"})
+        ' 8 bit: row y holds y * 4.
+        Dim m8(48 * 64 - 1) As Byte
+        For i As Integer = 0 To m8.Length - 1
+            m8(i) = CByte((i \ 64) * 4)
+        Next
+        Ui.Dicom(Path.Combine(folder, "m8.dcm"), 48, 64, "MONOCHROME2", 8, m8)
+        ' RGB: every pixel (200, 10, 20) but the first, (10, 20, 30); by pixel or by plane.
+        Dim rgb0(32 * 32 * 3 - 1) As Byte
+        For i As Integer = 0 To 32 * 32 - 1
+            rgb0(i * 3) = 200 : rgb0(i * 3 + 1) = 10 : rgb0(i * 3 + 2) = 20
+        Next
+        rgb0(0) = 10 : rgb0(1) = 20 : rgb0(2) = 30
+        Ui.Dicom(Path.Combine(folder, "rgb0.dcm"), 32, 32, "RGB", 8, rgb0, planar:=0)
+        Dim rgb1(32 * 32 * 3 - 1) As Byte
+        For i As Integer = 0 To 32 * 32 - 1
+            rgb1(i) = 200 : rgb1(1024 + i) = 10 : rgb1(2048 + i) = 20
+        Next
+        rgb1(0) = 10 : rgb1(1024) = 20 : rgb1(2048) = 30
+        Ui.Dicom(Path.Combine(folder, "rgb1.dcm"), 32, 32, "RGB", 8, rgb1, planar:=1)
+
+        Using f As FrmMain = Ui.Start()
+            Ui.Drop(f, Path.Combine(folder, "m8.dcm"))
+        End Using
+
+        Assert.Equal(Color.FromArgb(41, 41, 41), Ui.Pixel(Bmp("m16.bmp"), 10, 0))
+        Assert.Equal(Color.FromArgb(255, 255, 255), Ui.Pixel(Bmp("m16.bmp"), 10, 32))  ' evaluation band
+        Assert.Equal(Color.FromArgb(41, 41, 41), Ui.Pixel(Bmp("m16.bmp"), 10, 63))
+        Assert.Equal(Color.FromArgb(0, 0, 0), Ui.Pixel(Bmp("m16.bmp"), 0, 63))
+        Assert.Equal(Color.FromArgb(255, 255, 255), Ui.Pixel(Bmp("m16.bmp"), 63, 0))  ' clipped
+        Assert.Equal(Color.FromArgb(40, 40, 40), Ui.Pixel(Bmp("m8.bmp"), 5, 10))
+        Assert.Equal(Color.FromArgb(188, 188, 188), Ui.Pixel(Bmp("m8.bmp"), 63, 47))
+        For Each kind As String In {"rgb0.bmp", "rgb1.bmp"}
+            Assert.Equal(Color.FromArgb(10, 20, 30), Ui.Pixel(Bmp(kind), 0, 0))
+            Assert.Equal(Color.FromArgb(200, 10, 20), Ui.Pixel(Bmp(kind), 31, 31))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub A_name_with_a_JIS_part_is_decoded_to_kanji()
+        Dim folder As String = Ui.NewFolder()
+        Dim name As String = "YAMADA^TARO=" & ChrW(27) & "$B;3ED" & ChrW(27) & "(B"
+        Ui.Dicom(Path.Combine(folder, "jis.dcm"), 8, 8, "MONOCHROME2", 8, New Byte(63) {}, name)
+        Using f As FrmMain = Ui.Start()
+            Ui.Drop(f, Path.Combine(folder, "jis.dcm"))
+
+            Assert.StartsWith("YAMADA TARO ", f.TextBox4.Text)
+            Assert.EndsWith(" 山田", f.TextBox4.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Pixel_data_shorter_than_the_image_writes_no_bmp()
+        Dim folder As String = Ui.NewFolder()
+        Ui.Dicom(Path.Combine(folder, "short.dcm"), 64, 64, "MONOCHROME2", 8, New Byte(99) {})
+        Using f As FrmMain = Ui.Start()
+            Ui.Drop(f, Path.Combine(folder, "short.dcm"))
+
+            Assert.Empty(Directory.GetFiles(Ui.WorkFolder))
+            Assert.Null(f.PictureBox1.Image)
+        End Using
+    End Sub
+
+End Class

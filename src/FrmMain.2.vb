@@ -354,7 +354,7 @@ Partial Public Class FrmMain
 
         ch1 = BmpHeader(4)
         ch2 = BmpHeader(5)
-        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) / 256
+        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
 
         BmpHeader(3) = intHex4Digits
         BmpHeader(2) = lonBMP Mod 256
@@ -394,7 +394,7 @@ Partial Public Class FrmMain
         BmpHeader(36) = Int(lonBMP / 256 / 256 - BmpHeader(37) * 256)
         ch1 = BmpHeader(36)
         ch2 = BmpHeader(37)
-        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) / 256
+        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
         BmpHeader(35) = intHex4Digits
         BmpHeader(34) = lonBMP Mod 256
         BmpHeader(38) = 0

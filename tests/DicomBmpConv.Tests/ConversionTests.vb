@@ -13,12 +13,12 @@ Public Class ConversionTests
             BitConverter.GetBytes(CUShort((i Mod 64) * 16)).CopyTo(m16, i * 2)
         Next
         Ui.Dicom(Path.Combine(folder, "m16.dcm"), 64, 64, "MONOCHROME2", 16, m16, window:={"600", "1000", "100", "1"})
-        ' 8 bit: row y holds y * 4.
-        Dim m8(48 * 64 - 1) As Byte
+        ' 8 bit, 200 x 109 (a BMP of 65454 bytes): row y holds y * 2.
+        Dim m8(109 * 200 - 1) As Byte
         For i As Integer = 0 To m8.Length - 1
-            m8(i) = CByte((i \ 64) * 4)
+            m8(i) = CByte((i \ 200) * 2)
         Next
-        Ui.Dicom(Path.Combine(folder, "m8.dcm"), 48, 64, "MONOCHROME2", 8, m8)
+        Ui.Dicom(Path.Combine(folder, "m8.dcm"), 109, 200, "MONOCHROME2", 8, m8)
         ' RGB: every pixel (200, 10, 20) but the first, (10, 20, 30); by pixel or by plane.
         Dim rgb0(32 * 32 * 3 - 1) As Byte
         For i As Integer = 0 To 32 * 32 - 1
@@ -42,8 +42,11 @@ Public Class ConversionTests
         Assert.Equal(Color.FromArgb(41, 41, 41), Ui.Pixel(Bmp("m16.bmp"), 10, 63))
         Assert.Equal(Color.FromArgb(0, 0, 0), Ui.Pixel(Bmp("m16.bmp"), 0, 63))
         Assert.Equal(Color.FromArgb(255, 255, 255), Ui.Pixel(Bmp("m16.bmp"), 63, 0))  ' clipped
-        Assert.Equal(Color.FromArgb(40, 40, 40), Ui.Pixel(Bmp("m8.bmp"), 5, 10))
-        Assert.Equal(Color.FromArgb(188, 188, 188), Ui.Pixel(Bmp("m8.bmp"), 63, 47))
+        Assert.Equal(Color.FromArgb(20, 20, 20), Ui.Pixel(Bmp("m8.bmp"), 5, 10))
+        Assert.Equal(Color.FromArgb(216, 216, 216), Ui.Pixel(Bmp("m8.bmp"), 199, 108))
+        For Each written As String In Directory.GetFiles(Ui.WorkFolder)
+            Assert.Equal(New FileInfo(written).Length, BitConverter.ToInt32(File.ReadAllBytes(written), 2))
+        Next
         For Each kind As String In {"rgb0.bmp", "rgb1.bmp"}
             Assert.Equal(Color.FromArgb(10, 20, 30), Ui.Pixel(Bmp(kind), 0, 0))
             Assert.Equal(Color.FromArgb(200, 10, 20), Ui.Pixel(Bmp(kind), 31, 31))

@@ -79,7 +79,7 @@ Partial Public Class FrmMain
             Case "21"
                 intIdx = Val(TextBox1.Text & "") - 2
             Case "12"
-                intIdx = Val(TextBox1.Text & "") - 3
+                intIdx = Val(TextBox1.Text & "") - 2
             Case "22"
                 intIdx = Val(TextBox1.Text & "") - 4
         End Select

@@ -10,7 +10,7 @@ Partial Public Class FrmMain
         Dim inti2 As Integer
         Dim intCountPage As Integer
         Dim fileinfo1 As System.IO.FileInfo
-        ' Each mode moves the first shown index forward by its own step of 1, 2, 3 or 4. An
+        ' Each mode moves the first shown index forward by its number of panes, 1, 2, 2 or 4. An
         ' unrecognised mode leaves inti at 0, so no file matches below and every pane ends up
         ' empty.
         Select Case gstrMode
@@ -19,7 +19,7 @@ Partial Public Class FrmMain
             Case "21"
                 inti = Val(TextBox1.Text & "") + 2
             Case "12"
-                inti = Val(TextBox1.Text & "") + 3
+                inti = Val(TextBox1.Text & "") + 2
             Case "22"
                 inti = Val(TextBox1.Text & "") + 4
         End Select

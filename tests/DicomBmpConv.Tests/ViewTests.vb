@@ -36,11 +36,13 @@ Public Class ViewTests
             f.Button3.PerformClick()
             Assert.Equal("1", f.TextBox1.Text)
 
-            For Each layout As Tuple(Of Button, Integer) In {Tuple.Create(f.Button6, 2), Tuple.Create(f.Button7, 3), Tuple.Create(f.Button5, 1)}
+            For Each layout As Tuple(Of Button, Integer) In {Tuple.Create(f.Button6, 2), Tuple.Create(f.Button7, 2), Tuple.Create(f.Button5, 1)}
                 layout.Item1.PerformClick()
-                f.TextBox1.Text = "1"
+                f.TextBox1.Text = "2"
                 f.Button4.PerformClick()
-                Assert.Equal(CStr(1 + layout.Item2), f.TextBox1.Text)
+                Assert.Equal(CStr(2 + layout.Item2), f.TextBox1.Text)
+                f.Button3.PerformClick()
+                Assert.Equal("2", f.TextBox1.Text)
             Next
         End Using
     End Sub

@@ -12,17 +12,13 @@ Public Class ImportTests
         Return folder
     End Function
 
-    Private Function WorkFiles() As String()
-        Return Directory.GetFiles(Ui.WorkFolder).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray()
-    End Function
-
     <Fact>
     Public Sub Import_by_dialog_converts_copies_and_shows_the_folder()
         Dim folder As String = MixedFolder()
         Using f As FrmMain = Ui.Start()
             Ui.Answering(Sub() f.Button2.PerformClick(), Ui.OpenFile(Path.Combine(folder, "notes.txt")))
 
-            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, WorkFiles())
+            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, Ui.Names(Ui.WorkFolder))
             Assert.Equal("3", f.TextBox2.Text)
             Assert.Equal("1", f.TextBox1.Text)
             Assert.NotNull(f.PictureBox1.Image)
@@ -42,7 +38,7 @@ Public Class ImportTests
         Using f As FrmMain = Ui.Start()
             Assert.Equal(DragDropEffects.Copy, Ui.Drop(f, Path.Combine(folder, "a.png")))
 
-            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, WorkFiles())
+            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, Ui.Names(Ui.WorkFolder))
             Assert.Equal("3", f.TextBox2.Text)
             Assert.NotNull(f.PictureBox1.Image)
         End Using
@@ -60,13 +56,13 @@ Public Class ImportTests
             Ui.Answering(Sub() f.Button2.PerformClick(), Sub(w) Ui.Press(w, "Cancel"))
             Ui.Drop(f, Path.Combine(folder, "notes.txt"))
             Assert.Equal("3", f.TextBox2.Text)
-            Assert.Equal(3, WorkFiles().Length)
+            Assert.Equal(3, Ui.Names(Ui.WorkFolder).Length)
 
             ' A folder without images empties the working folder and shows nothing.
             Ui.Answering(Sub() f.Button2.PerformClick(), Ui.OpenFile(Path.Combine(empty, "notes.txt")))
             Assert.Equal("0", f.TextBox2.Text)
             Assert.Equal("0", f.TextBox1.Text)
-            Assert.Empty(WorkFiles())
+            Assert.Empty(Ui.Names(Ui.WorkFolder))
             Assert.Null(f.PictureBox1.Image)
         End Using
     End Sub
@@ -77,7 +73,7 @@ Public Class ImportTests
             Ui.Drop(f, Path.Combine(MixedFolder(), "a.png"))
             Ui.Answering(Sub() f.Button2.PerformClick(), Ui.OpenFile(Path.Combine(Ui.WorkFolder, "a.png")))
 
-            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, WorkFiles())
+            Assert.Equal({"a.png", "b.jpg", "ct.bmp"}, Ui.Names(Ui.WorkFolder))
             Assert.Equal("3", f.TextBox2.Text)
         End Using
     End Sub

@@ -1,9 +1,5 @@
 Public Class SaveTests
 
-    Private Function Names(ByVal folder As String) As String()
-        Return Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray()
-    End Function
-
     ''' <summary>Imports two PNGs and opens the print panel, which makes the temp folder.</summary>
     Private Function StartWithPanel() As FrmMain
         Dim folder As String = Ui.NewFolder()
@@ -23,7 +19,7 @@ Public Class SaveTests
             Dim said As New List(Of String)
             Ui.Answering(Sub() f.Button11.PerformClick(), Ui.ChooseFolder(target), Ui.Ok(said))
 
-            Assert.Equal({"a.png", "b.png"}, Names(Path.Combine(target, "BMP")))
+            Assert.Equal({"a.png", "b.png"}, Ui.Names(Path.Combine(target, "BMP")))
             Assert.Equal({target & "\BMP\にBMP画像を保存しました。"}, said)
         End Using
     End Sub
@@ -47,7 +43,7 @@ Public Class SaveTests
         Dim target As String = Ui.NewFolder()
         Using f As FrmMain = StartWithPanel()
             Ui.Mouse(f.PictureBox1, "OnMouseUp", MouseButtons.Right, 10, 10)
-            Dim saved As String() = Names(Ui.TempFolder)
+            Dim saved As String() = Ui.Names(Ui.TempFolder)
 
             Assert.Equal("SELECTIMG", f.TextBox7.Text)
             f.TextBox7.Text = "MINE"
@@ -56,8 +52,8 @@ Public Class SaveTests
             Ui.Answering(Sub() f.Button15.PerformClick(), Ui.ChooseFolder(target), Ui.Ok(New List(Of String)))
 
             Assert.Single(saved)
-            Assert.Equal(saved, Names(Path.Combine(target, "MINE")))
-            Assert.Equal(saved, Names(Path.Combine(target, "SELECTIMG")))
+            Assert.Equal(saved, Ui.Names(Path.Combine(target, "MINE")))
+            Assert.Equal(saved, Ui.Names(Path.Combine(target, "SELECTIMG")))
         End Using
     End Sub
 

@@ -130,6 +130,11 @@ Module Ui
         Return path
     End Function
 
+    ''' <summary>The names of a folder's files, sorted.</summary>
+    Function Names(ByVal folder As String) As String()
+        Return Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray()
+    End Function
+
     Sub Png(ByVal path As String, ByVal width As Integer, ByVal height As Integer, ByVal color As Color)
         Using b As New Bitmap(width, height)
             Using g As Graphics = Graphics.FromImage(b)

@@ -298,7 +298,9 @@ Partial Public Class FrmMain
         Me.PictureBox5.Size = New System.Drawing.Size(520, 419)
         Me.PictureBox5.Visible = False
         '
-        'PictureBox2
+        'PictureBox2 (PictureBox2, 6, 7, 8 hold the full-size images and PictureBox18-25 the print
+        'slots; they stay visible but off the form, because Mono sizes an AutoSize box only while
+        'it is visible)
         '
         Me.PictureBox2.Location = New System.Drawing.Point(-10000, -10000)
         Me.PictureBox2.Name = "PictureBox2"

@@ -122,6 +122,7 @@ Partial Public Class FrmMain
                 If strResult = "7FE00010" Then
                     strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonLineOrderDatas & "  ppoint:" & intPointer + 8
                     lonDataPt = intPointer + 8
+                    If Chr(TmpBuf(4)) & Chr(TmpBuf(3)) = "OW" Or Chr(TmpBuf(4)) & Chr(TmpBuf(3)) = "OB" Then lonDataPt = lonDataPt + 4
                     Exit For
                 End If
 

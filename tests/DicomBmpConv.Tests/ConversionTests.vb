@@ -54,6 +54,24 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub An_explicit_VR_file_converts_from_the_first_pixel_byte()
+        Dim folder As String = Ui.NewFolder()
+        ' RGB by pixel: every pixel (200, 10, 20) but the first, (10, 20, 30).
+        Dim rgb(32 * 32 * 3 - 1) As Byte
+        For i As Integer = 0 To 32 * 32 - 1
+            rgb(i * 3) = 200 : rgb(i * 3 + 1) = 10 : rgb(i * 3 + 2) = 20
+        Next
+        rgb(0) = 10 : rgb(1) = 20 : rgb(2) = 30
+        Ui.Dicom(Path.Combine(folder, "explicit.dcm"), 32, 32, "RGB", 8, rgb, planar:=0, explicitVR:=True)
+        Using f As FrmMain = Ui.Start()
+            Ui.Drop(f, Path.Combine(folder, "explicit.dcm"))
+        End Using
+
+        Assert.Equal(Color.FromArgb(10, 20, 30), Ui.Pixel(Bmp("explicit.bmp"), 0, 0))
+        Assert.Equal(Color.FromArgb(200, 10, 20), Ui.Pixel(Bmp("explicit.bmp"), 0, 31))
+    End Sub
+
+    <Fact>
     Public Sub A_name_with_a_JIS_part_is_decoded_to_kanji()
         Dim folder As String = Ui.NewFolder()
         Dim name As String = "YAMADA^TARO=" & ChrW(27) & "$B;3ED" & ChrW(27) & "(B"

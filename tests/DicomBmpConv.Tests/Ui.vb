@@ -152,39 +152,51 @@ Module Ui
 
     ''' <summary>
     ''' Writes a DICOM file as the converter reads it: preamble, DICM, the transfer syntax in
-    ''' explicit VR, then implicit-VR elements ending with the pixel data.
+    ''' explicit VR, then implicit-VR elements (or explicit-VR ones, for explicitVR) ending with
+    ''' the pixel data.
     ''' </summary>
     Sub Dicom(ByVal path As String, ByVal rows As Integer, ByVal columns As Integer, ByVal photometric As String,
               ByVal bits As Integer, ByVal pixels As Byte(), Optional ByVal name As String = "TEST^PATIENT",
-              Optional ByVal planar As Integer = -1, Optional ByVal window As String() = Nothing)
+              Optional ByVal planar As Integer = -1, Optional ByVal window As String() = Nothing,
+              Optional ByVal explicitVR As Boolean = False)
+        Dim vr As Func(Of String, String) = Function(v) If(explicitVR, v, Nothing)
         Using o As New BinaryWriter(File.Create(path))
             o.Write(New Byte(127) {})
             o.Write(Encoding.ASCII.GetBytes("DICM"))
-            Dim syntax As Byte() = Encoding.ASCII.GetBytes("1.2.840.10008.1.2" & ChrW(0))
+            Dim syntax As Byte() = Encoding.ASCII.GetBytes("1.2.840.10008.1.2" & If(explicitVR, ".1", "") & ChrW(0))
             o.Write(CUShort(2)) : o.Write(CUShort(&H10)) : o.Write(Encoding.ASCII.GetBytes("UI")) : o.Write(CUShort(syntax.Length)) : o.Write(syntax)
-            Element(o, &H8, &H20, "20261215")
-            Element(o, &H10, &H10, name)
-            Element(o, &H28, &H4, photometric)
-            If planar >= 0 Then Element(o, &H28, &H6, BitConverter.GetBytes(CUShort(planar)))
-            Element(o, &H28, &H10, BitConverter.GetBytes(CUShort(rows)))
-            Element(o, &H28, &H11, BitConverter.GetBytes(CUShort(columns)))
-            Element(o, &H28, &H100, BitConverter.GetBytes(CUShort(bits)))
+            Element(o, &H8, &H20, "20261215", vr("DA"))
+            Element(o, &H10, &H10, name, vr("PN"))
+            Element(o, &H28, &H4, photometric, vr("CS"))
+            If planar >= 0 Then Element(o, &H28, &H6, BitConverter.GetBytes(CUShort(planar)), vr("US"))
+            Element(o, &H28, &H10, BitConverter.GetBytes(CUShort(rows)), vr("US"))
+            Element(o, &H28, &H11, BitConverter.GetBytes(CUShort(columns)), vr("US"))
+            Element(o, &H28, &H100, BitConverter.GetBytes(CUShort(bits)), vr("US"))
             If window IsNot Nothing Then
                 For i As Integer = 0 To 3
-                    Element(o, &H28, CUShort(&H1050 + i), window(i))
+                    Element(o, &H28, CUShort(&H1050 + i), window(i), vr("DS"))
                 Next
             End If
-            Element(o, &H7FE0, &H10, pixels)
+            Element(o, &H7FE0, &H10, pixels, vr("OB"))
         End Using
     End Sub
 
-    Private Sub Element(ByVal o As BinaryWriter, ByVal group As UShort, ByVal number As UShort, ByVal value As String)
+    Private Sub Element(ByVal o As BinaryWriter, ByVal group As UShort, ByVal number As UShort, ByVal value As String, ByVal vr As String)
         If value.Length Mod 2 = 1 Then value &= " "
-        Element(o, group, number, Encoding.ASCII.GetBytes(value))
+        Element(o, group, number, Encoding.ASCII.GetBytes(value), vr)
     End Sub
 
-    Private Sub Element(ByVal o As BinaryWriter, ByVal group As UShort, ByVal number As UShort, ByVal value As Byte())
-        o.Write(group) : o.Write(number) : o.Write(CUInt(value.Length)) : o.Write(value)
+    ''' <summary>One element; vr Nothing writes it in implicit VR.</summary>
+    Private Sub Element(ByVal o As BinaryWriter, ByVal group As UShort, ByVal number As UShort, ByVal value As Byte(), ByVal vr As String)
+        o.Write(group) : o.Write(number)
+        If vr Is Nothing Then
+            o.Write(CUInt(value.Length))
+        ElseIf vr = "OB" Then
+            o.Write(Encoding.ASCII.GetBytes(vr)) : o.Write(CUShort(0)) : o.Write(CUInt(value.Length))
+        Else
+            o.Write(Encoding.ASCII.GetBytes(vr)) : o.Write(CUShort(value.Length))
+        End If
+        o.Write(value)
     End Sub
 
 End Module

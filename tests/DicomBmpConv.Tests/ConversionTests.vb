@@ -4,6 +4,16 @@ Public Class ConversionTests
         Return Path.Combine(Ui.WorkFolder, name)
     End Function
 
+    ''' <summary>32 x 32 RGB by pixel: every pixel (200, 10, 20) but the first, (10, 20, 30).</summary>
+    Private Function RgbByPixel() As Byte()
+        Dim rgb(32 * 32 * 3 - 1) As Byte
+        For i As Integer = 0 To 32 * 32 - 1
+            rgb(i * 3) = 200 : rgb(i * 3 + 1) = 10 : rgb(i * 3 + 2) = 20
+        Next
+        rgb(0) = 10 : rgb(1) = 20 : rgb(2) = 30
+        Return rgb
+    End Function
+
     <Fact>
     Public Sub Each_photometric_kind_converts_to_the_right_pixels()
         Dim folder As String = Ui.NewFolder()
@@ -20,12 +30,7 @@ Public Class ConversionTests
         Next
         Ui.Dicom(Path.Combine(folder, "m8.dcm"), 109, 200, "MONOCHROME2", 8, m8)
         ' RGB: every pixel (200, 10, 20) but the first, (10, 20, 30); by pixel or by plane.
-        Dim rgb0(32 * 32 * 3 - 1) As Byte
-        For i As Integer = 0 To 32 * 32 - 1
-            rgb0(i * 3) = 200 : rgb0(i * 3 + 1) = 10 : rgb0(i * 3 + 2) = 20
-        Next
-        rgb0(0) = 10 : rgb0(1) = 20 : rgb0(2) = 30
-        Ui.Dicom(Path.Combine(folder, "rgb0.dcm"), 32, 32, "RGB", 8, rgb0, planar:=0)
+        Ui.Dicom(Path.Combine(folder, "rgb0.dcm"), 32, 32, "RGB", 8, RgbByPixel(), planar:=0)
         Dim rgb1(32 * 32 * 3 - 1) As Byte
         For i As Integer = 0 To 32 * 32 - 1
             rgb1(i) = 200 : rgb1(1024 + i) = 10 : rgb1(2048 + i) = 20
@@ -56,13 +61,7 @@ Public Class ConversionTests
     <Fact>
     Public Sub An_explicit_VR_file_converts_from_the_first_pixel_byte()
         Dim folder As String = Ui.NewFolder()
-        ' RGB by pixel: every pixel (200, 10, 20) but the first, (10, 20, 30).
-        Dim rgb(32 * 32 * 3 - 1) As Byte
-        For i As Integer = 0 To 32 * 32 - 1
-            rgb(i * 3) = 200 : rgb(i * 3 + 1) = 10 : rgb(i * 3 + 2) = 20
-        Next
-        rgb(0) = 10 : rgb(1) = 20 : rgb(2) = 30
-        Ui.Dicom(Path.Combine(folder, "explicit.dcm"), 32, 32, "RGB", 8, rgb, planar:=0, explicitVR:=True)
+        Ui.Dicom(Path.Combine(folder, "explicit.dcm"), 32, 32, "RGB", 8, RgbByPixel(), planar:=0, explicitVR:=True)
         Using f As FrmMain = Ui.Start()
             Ui.Drop(f, Path.Combine(folder, "explicit.dcm"))
         End Using

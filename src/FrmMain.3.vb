@@ -329,7 +329,7 @@ Partial Public Class FrmMain
 
                 ' When the drop comes from the working folder itself, its files are kept and not
                 ' copied onto themselves.
-                If strFolder <> "\toa\bmpimage\" Then
+                If String.Compare(strFolder, "\toa\bmpimage\", True) <> 0 Then
                     DeleteFiles("\toa\bmpimage")
                 End If
 
@@ -370,7 +370,7 @@ Partial Public Class FrmMain
                                 lngBmpNo = lngBmpNo + 1
                                 gintImageCnt = gintImageCnt + 1
                             Case ".bmp", ".jpg", ".png", ".BMP", ".JPG", ".PNG"
-                                If strFolder <> "\toa\bmpimage\" Then
+                                If String.Compare(strFolder, "\toa\bmpimage\", True) <> 0 Then
                                     System.IO.File.Copy(objFileInfo2.FullName, "\toa\bmpimage\" & objFileInfo2.Name, True)
                                 End If
                                 lngBmpNo = lngBmpNo + 1

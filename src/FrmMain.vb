@@ -210,7 +210,7 @@ Partial Public Class FrmMain
 
         ' When the import folder is the working folder itself, its files are the source and must
         ' not be deleted.
-        If strIptPath = "\toa\bmpimage\" = False Then
+        If String.Compare(strIptPath, "\toa\bmpimage\", True) <> 0 Then
             Call DeleteFiles("\toa\bmpimage")
         End If
 
@@ -253,7 +253,7 @@ Partial Public Class FrmMain
                     ' number converted.
                     gintImageCnt = gintImageCnt + 1
                 Case ".bmp", ".jpg", ".png", ".BMP", ".JPG", ".PNG"
-                    If strIptPath = "\toa\bmpimage\" = False Then
+                    If String.Compare(strIptPath, "\toa\bmpimage\", True) <> 0 Then
                         ' The overwrite flag lets a file with the same name replace one left in
                         ' the working folder.
                         File.Copy(fileinfo2.FullName, "\toa\bmpimage\" & fileinfo2.Name, True)

@@ -341,7 +341,7 @@ Partial Public Class FrmMain
         End If
         Debug.Print("lWL=" & WL & "  lWW=" & WW)
 
-        If lonImageWidth < 0 Or lonImageHeight < 0 Then GoTo EXIT_SUB
+        If lonDataPt = 0 Or lonImageWidth < 0 Or lonImageHeight < 0 Then GoTo EXIT_SUB
         If lonDataPt + CLng(lonImageWidth) * lonImageHeight > FileLen(strDcmFileName) Then GoTo EXIT_SUB
 
         lonPaddingByte = lonImageWidth Mod 4

@@ -84,9 +84,11 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub Pixel_data_shorter_than_the_image_writes_no_bmp()
+    Public Sub Pixel_data_shorter_than_the_image_or_not_found_writes_no_bmp()
         Dim folder As String = Ui.NewFolder()
         Ui.Dicom(Path.Combine(folder, "short.dcm"), 64, 64, "MONOCHROME2", 8, New Byte(99) {})
+        ' The pixel data tag comes after more elements than the converter reads.
+        Ui.Dicom(Path.Combine(folder, "late.dcm"), 64, 64, "MONOCHROME2", 8, New Byte(4095) {}, privateElements:=500)
         Using f As FrmMain = Ui.Start()
             Ui.Drop(f, Path.Combine(folder, "short.dcm"))
 

@@ -153,12 +153,12 @@ Module Ui
     ''' <summary>
     ''' Writes a DICOM file as the converter reads it: preamble, DICM, the transfer syntax in
     ''' explicit VR, then implicit-VR elements (or explicit-VR ones, for explicitVR) ending with
-    ''' the pixel data.
+    ''' privateElements short private ones and the pixel data.
     ''' </summary>
     Sub Dicom(ByVal path As String, ByVal rows As Integer, ByVal columns As Integer, ByVal photometric As String,
               ByVal bits As Integer, ByVal pixels As Byte(), Optional ByVal name As String = "TEST^PATIENT",
               Optional ByVal planar As Integer = -1, Optional ByVal window As String() = Nothing,
-              Optional ByVal explicitVR As Boolean = False)
+              Optional ByVal explicitVR As Boolean = False, Optional ByVal privateElements As Integer = 0)
         Dim vr As Func(Of String, String) = Function(v) If(explicitVR, v, Nothing)
         Using o As New BinaryWriter(File.Create(path))
             o.Write(New Byte(127) {})
@@ -177,6 +177,9 @@ Module Ui
                     Element(o, &H28, CUShort(&H1050 + i), window(i), vr("DS"))
                 Next
             End If
+            For i As Integer = 1 To privateElements
+                Element(o, &H9, CUShort(&H1000 + i), "AB", vr("LO"))
+            Next
             Element(o, &H7FE0, &H10, pixels, vr("OB"))
         End Using
     End Sub

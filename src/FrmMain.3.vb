@@ -57,8 +57,16 @@ Partial Public Class FrmMain
         ' AutoSize is set before the image is assigned, so the box takes the image's pixel size.
         PictureBox2.SizeMode = PictureBoxSizeMode.AutoSize
         MyFS = New System.IO.FileStream(strFileName, IO.FileMode.Open)
-        PictureBox2.Image = System.Drawing.Image.FromStream(MyFS)
-        MyFS.Close()
+        ' The box gets its own copy, because an image read from a stream needs that stream for as
+        ' long as it lives. The copy it replaces is released.
+        Try
+            Using objLoaded As Image = System.Drawing.Image.FromStream(MyFS)
+                If Not (PictureBox2.Image Is Nothing) Then PictureBox2.Image.Dispose()
+                PictureBox2.Image = New Bitmap(objLoaded)
+            End Using
+        Finally
+            MyFS.Close()
+        End Try
 
     End Sub
 

@@ -254,10 +254,17 @@ Partial Public Class FrmMain
         ' An empty path returns and leaves the previous image in place.
         If Len(strFilename) = 0 Then Exit Sub
         PictureBox6.SizeMode = PictureBoxSizeMode.AutoSize
-        ' FileMode.Open throws if the file no longer exists.
+        ' FileMode.Open throws if the file no longer exists. As in DispOneImagePic2, the box gets its own
+        ' copy of the image, and the copy it replaces is released.
         Dim stream1 As New FileStream(strFilename, FileMode.Open)
-        PictureBox6.Image = Image.FromStream(stream1)
-        stream1.Close()
+        Try
+            Using objLoaded As Image = Image.FromStream(stream1)
+                If Not (PictureBox6.Image Is Nothing) Then PictureBox6.Image.Dispose()
+                PictureBox6.Image = New Bitmap(objLoaded)
+            End Using
+        Finally
+            stream1.Close()
+        End Try
     End Sub
 
     Public Sub DispOneImagePic7(ByVal pfileName As String)
@@ -266,8 +273,14 @@ Partial Public Class FrmMain
         If Len(strFilename) = 0 Then Exit Sub
         PictureBox7.SizeMode = PictureBoxSizeMode.AutoSize
         Dim stream1 As New FileStream(strFilename, FileMode.Open)
-        PictureBox7.Image = Image.FromStream(stream1)
-        stream1.Close()
+        Try
+            Using objLoaded As Image = Image.FromStream(stream1)
+                If Not (PictureBox7.Image Is Nothing) Then PictureBox7.Image.Dispose()
+                PictureBox7.Image = New Bitmap(objLoaded)
+            End Using
+        Finally
+            stream1.Close()
+        End Try
     End Sub
     Public Sub DispOneImagePic8(ByVal pfileName As String)
         Dim strFilename As String
@@ -275,8 +288,14 @@ Partial Public Class FrmMain
         If Len(strFilename) = 0 Then Exit Sub
         PictureBox8.SizeMode = PictureBoxSizeMode.AutoSize
         Dim stream1 As New FileStream(strFilename, FileMode.Open)
-        PictureBox8.Image = Image.FromStream(stream1)
-        stream1.Close()
+        Try
+            Using objLoaded As Image = Image.FromStream(stream1)
+                If Not (PictureBox8.Image Is Nothing) Then PictureBox8.Image.Dispose()
+                PictureBox8.Image = New Bitmap(objLoaded)
+            End Using
+        Finally
+            stream1.Close()
+        End Try
     End Sub
 
     ''' <summary>

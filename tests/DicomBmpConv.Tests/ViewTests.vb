@@ -69,6 +69,11 @@ Public Class ViewTests
             ' The fourth image of the working folder is drawn in the bottom-right pane.
             Dim fourth As Color = Ui.Pixel(Directory.GetFiles(Ui.WorkFolder)(3), 0, 0)
             Assert.Equal(fourth, CType(f.PictureBox5.Image, Bitmap).GetPixel(10, 10))
+            ' The next page releases the source images it replaces.
+            Dim replaced As Image() = {f.PictureBox2.Image, f.PictureBox6.Image, f.PictureBox7.Image}
+            f.Button4.PerformClick()
+            Assert.All(replaced, Sub(i) Assert.Throws(Of ArgumentException)(Function() i.Width))
+            f.Button3.PerformClick()
 
             f.Size = New Size(1000, 700)
             Assert.Equal(New Rectangle(146 + 420, 3 + 329, 420, 329), f.PictureBox5.Bounds)

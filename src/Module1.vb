@@ -230,9 +230,9 @@ Module Module1
                 Case "U"
                     strtmp = strtmp + Hex(AscW(refss))
                 Case "S"
-                    strtmp = strtmp + Hex(Asc(refss))
+                    strtmp = strtmp + Hex(Asc(refss) And &HFFFF)
                 Case Else
-                    refss = Hex(Asc(refss))
+                    refss = Hex(Asc(refss) And &HFFFF)
                     rh = CInt(Val("&H" & Left(refss, 2)))
                     rl = CInt(Val("&H" & Right(refss, 2)))
                     ' Converts Shift_JIS to JIS. For example, 88 9F gives (0x88-0x70)*2 = 30 and
@@ -389,8 +389,9 @@ Module Module1
         gbiData(5) = Int((intLen - gbiData(7) * 256 * 256 * 256 - gbiData(6) * 256 * 256) / 256)
         gbiData(4) = intLen Mod 256
         If intLen > 0 Then
+            Dim bytValue() As Byte = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(strData)
             For Q = 1 To intLen
-                gbiData(7 + Q) = Asc(Mid(strData, Q, 1))
+                gbiData(7 + Q) = bytValue(Q - 1)
             Next Q
         End If
     End Sub
@@ -437,8 +438,9 @@ Module Module1
         gbiData(6) = Int((intLen - gbiData(4) * 256 * 256 * 256 - gbiData(5) * 256 * 256) / 256)
         gbiData(7) = intLen Mod 256
         If intLen > 0 Then
+            Dim bytValue() As Byte = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(strData)
             For Q = 1 To intLen
-                gbiData(7 + Q) = Asc(Mid(strData, Q, 1))
+                gbiData(7 + Q) = bytValue(Q - 1)
             Next Q
         End If
     End Sub

@@ -97,4 +97,17 @@ Public Class ConversionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Kanji_round_trip_through_K2A_and_go_into_tag_data_as_Shift_JIS_bytes()
+        Assert.Equal("3B334544", K2A("山田", "J"))
+        Assert.Equal("山田", A2K(K2A("山田", "J"), "J"))
+        Assert.Equal("8E529363", K2A("山田", "S"))
+        Assert.Equal(";3ED", K2A("山田", "A"))
+
+        MakeTagData("0010", "0010", "山田")
+        Assert.Equal(New Byte() {&H10, 0, &H10, 0, 4, 0, 0, 0, &H8E, &H52, &H93, &H63}, gbiData)
+        MakeTagDataBig("0010", "0010", "山田")
+        Assert.Equal(New Byte() {0, &H10, 0, &H10, 0, 0, 0, 4, &H8E, &H52, &H93, &H63}, gbiData)
+    End Sub
+
 End Class

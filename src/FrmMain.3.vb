@@ -535,6 +535,7 @@ Partial Public Class FrmMain
             'NEW BOMPで画像を作成
             bmp = New Bitmap(PictureBox2.Image)
             With PictureBox9
+                If Not (.Image Is Nothing) Then .Image.Dispose()
                 .Image = New Bitmap(512, 512)
                 .SizeMode = PictureBoxSizeMode.AutoSize
                 gr = Graphics.FromImage(.Image)
@@ -795,6 +796,7 @@ Partial Public Class FrmMain
             ' the top-left corner.
             g.ScaleTransform(sng, sng)
             g.DrawImage(PictureBox2.Image, 0, 0, PictureBox2.Width, PictureBox2.Height)
+            g.Dispose()
 
             .Refresh()
         End With

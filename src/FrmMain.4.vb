@@ -352,6 +352,7 @@ Partial Public Class FrmMain
             graphObject.ScaleTransform(sngRatio, sngRatio)
             graphObject.DrawImage(PictureBox6.Image, 0, 0, PictureBox6.Width, PictureBox6.Height)
             pcrt.Refresh()
+            graphObject.Dispose()
         End With
     End Sub
 
@@ -400,6 +401,7 @@ Partial Public Class FrmMain
             graphObject.ScaleTransform(sngRatio, sngRatio)
             graphObject.DrawImage(PictureBox7.Image, 0, 0, PictureBox7.Width, PictureBox7.Height)
             pcrt.Refresh()
+            graphObject.Dispose()
         End With
     End Sub
     ''' <summary>
@@ -447,6 +449,7 @@ Partial Public Class FrmMain
             graphObject.ScaleTransform(sngRatio, sngRatio)
             graphObject.DrawImage(PictureBox8.Image, 0, 0, PictureBox8.Width, PictureBox8.Height)
             pcrt.Refresh()
+            graphObject.Dispose()
         End With
     End Sub
 
@@ -480,6 +483,7 @@ Partial Public Class FrmMain
             ' The crop works on a copy, which is disposed after drawing.
             bmpTemp = New Bitmap(PictureBox6.Image)
             With PictureBox9
+                If Not (.Image Is Nothing) Then .Image.Dispose()
                 .Image = New Bitmap(512, 512)
                 .SizeMode = PictureBoxSizeMode.AutoSize
 
@@ -551,6 +555,7 @@ Partial Public Class FrmMain
             recDrawRec = New Rectangle(Xpos2 - 256, Ypos2 - 256, 512, 512)
             bmpTemp = New Bitmap(PictureBox7.Image)
             With PictureBox9
+                If Not (.Image Is Nothing) Then .Image.Dispose()
                 .Image = New Bitmap(512, 512)
                 .SizeMode = PictureBoxSizeMode.AutoSize
 
@@ -613,6 +618,7 @@ Partial Public Class FrmMain
             recDrawRec = New Rectangle(Xpos2 - 256, Ypos2 - 256, 512, 512)
             bmpTemp = New Bitmap(PictureBox8.Image)
             With PictureBox9
+                If Not (.Image Is Nothing) Then .Image.Dispose()
                 .Image = New Bitmap(512, 512)
                 .SizeMode = PictureBoxSizeMode.AutoSize
 

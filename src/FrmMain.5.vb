@@ -292,6 +292,7 @@ Partial Public Class FrmMain
         ' Any other value keeps PictureBox2 as set above.
         Select Case pstrPicNo
             Case "Pic01"
+                wrkoutBitmap.Dispose()
                 With Me.PictureBox2
                     If PictureBox2.Image Is Nothing Then
                         Exit Sub
@@ -304,6 +305,7 @@ Partial Public Class FrmMain
                 wrkoutBitmap = New Bitmap(Me.PictureBox2.Image)
 
             Case "Pic03"
+                wrkoutBitmap.Dispose()
                 With Me.PictureBox6
                     If PictureBox6.Image Is Nothing Then
                         ' If the chosen box is empty, the method returns without filling any slot.
@@ -317,6 +319,7 @@ Partial Public Class FrmMain
                 wrkoutBitmap = New Bitmap(Me.PictureBox6.Image)
 
             Case "Pic04"
+                wrkoutBitmap.Dispose()
                 With Me.PictureBox7
                     If PictureBox7.Image Is Nothing Then
                         Exit Sub
@@ -329,6 +332,7 @@ Partial Public Class FrmMain
                 wrkoutBitmap = New Bitmap(Me.PictureBox7.Image)
 
             Case "Pic05"
+                wrkoutBitmap.Dispose()
                 With Me.PictureBox8
                     If PictureBox8.Image Is Nothing Then
                         Exit Sub
@@ -486,6 +490,7 @@ Partial Public Class FrmMain
             Call DispPic25toPic17()
             Exit Sub
         End If
+        wrkoutBitmap.Dispose()
 
     End Sub
 
@@ -566,6 +571,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -628,6 +634,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -690,6 +697,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -752,6 +760,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -814,6 +823,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -876,6 +886,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -938,6 +949,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 
@@ -1000,6 +1012,7 @@ Partial Public Class FrmMain
         ' PictureBoxに表示
         pbT.Refresh()
         '後処理
+        grs.Dispose()
         pbT = Nothing
     End Sub
 #End Region

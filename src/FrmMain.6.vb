@@ -27,7 +27,9 @@ Partial Public Class FrmMain
         ' Appending "" turns a Nothing text into an empty string; the name line is printed only
         ' when there is some text.
         If Len(TextBox4.Text & "") >= 1 Then
-            g.DrawString("患者名：　" & TextBox4.Text & "　様", New Font("ＭＳ Ｐゴシック", 12), Brushes.Black, 15, 12)
+            Using fntName As New Font("ＭＳ Ｐゴシック", 12)
+                g.DrawString("患者名：　" & TextBox4.Text & "　様", fntName, Brushes.Black, 15, 12)
+            End Using
         End If
         ' Only "02", "03" and "08" are recognised; any other value, including "2" without the
         ' leading zero, prints just the patient name. Each layout prints only its first slots
@@ -251,6 +253,8 @@ Partial Public Class FrmMain
                     e.Graphics.DrawImage(PictureBox25.Image, 100, 211, intDspWidth, intDspHeight)
                 End If
         End Select
+        myPen.Dispose()
+        MyFont.Dispose()
 
     End Sub
 
@@ -328,21 +332,25 @@ Partial Public Class FrmMain
         ' source ends the method without a message.
         Select Case pstrPicNo
             Case Is = "Pic01"
+                objBMP.Dispose()
                 If PictureBox2.Image Is Nothing Then Exit Sub
                 dspWidth = PictureBox2.Width
                 dspHeight = PictureBox2.Height
                 objBMP = New Bitmap(PictureBox2.Image)
             Case Is = "Pic03"
+                objBMP.Dispose()
                 If PictureBox6.Image Is Nothing Then Exit Sub
                 dspWidth = PictureBox6.Width
                 dspHeight = PictureBox6.Height
                 objBMP = New Bitmap(PictureBox6.Image)
             Case Is = "Pic04"
+                objBMP.Dispose()
                 If PictureBox7.Image Is Nothing Then Exit Sub
                 dspWidth = PictureBox7.Width
                 dspHeight = PictureBox7.Height
                 objBMP = New Bitmap(PictureBox7.Image)
             Case Is = "Pic05"
+                objBMP.Dispose()
                 If PictureBox8.Image Is Nothing Then Exit Sub
                 dspWidth = PictureBox8.Width
                 dspHeight = PictureBox8.Height
@@ -353,10 +361,12 @@ Partial Public Class FrmMain
 
         If Math.Abs(gintXposEnd - gintXposStart) < 20 Then
             MsgBox("範囲指定が小さいです。")
+            objBMP.Dispose()
             Exit Sub
         End If
         If Math.Abs(gintYposEnd - gintYposStart) < 20 Then
             MsgBox("範囲指定が小さいです。")
+            objBMP.Dispose()
             Exit Sub
         End If
 
@@ -370,10 +380,12 @@ Partial Public Class FrmMain
         ' is rejected, not swapped.
         If gintXposStart > gintXposEnd Then
             MsgBox("左上から右下に範囲指定して下さい")
+            objBMP.Dispose()
             Exit Sub
         End If
         If gintYposStart > gintYposEnd Then
             MsgBox("左上から右下に範囲指定して下さい")
+            objBMP.Dispose()
             Exit Sub
         End If
         Debug.Print("intXYPos(1)=" & intXYPos(1) & "  intXYPos(2)=" & intXYPos(2) & "  intXYPos(3)=" & intXYPos(3) & "  intXYPos(4)=" & intXYPos(4))
@@ -487,7 +499,7 @@ Partial Public Class FrmMain
             End With
             Call DispPic25toPic17()
         Else
-
+            objBMP.Dispose()
         End If
     End Sub
 

@@ -541,11 +541,11 @@ Partial Public Class FrmMain
                     dblHigh = bytPointer(Pcn + 2)
                     lonPixelValue = CLng(dblHigh) * 256 + CLng(dblLow)
 
-                    lonPixelValue = CLng(sngRescaleSlope * lonPixelValue + lonRescaleIntercept)
-
-                    If lonPixelValue > 32768 Then
-                        lonPixelValue = lonPixelValue - 65536 + 1
+                    If lonPixelValue >= 32768 Then
+                        lonPixelValue = lonPixelValue - 65536
                     End If
+
+                    lonPixelValue = CLng(sngRescaleSlope * lonPixelValue + lonRescaleIntercept)
 
                     lonPixelValue = CLng((lonPixelValue - WL + WW / 2) * 255 / WW)
 

@@ -239,7 +239,7 @@ Partial Public Class FrmMain
                                                     Case &H28, &H29
                                                         strVR = ""
                                                         j = lonSetTarget(k) + 3
-                                                        lonDataIntegerLen = lonSetTarget(k + 1) - lonSetTarget(k) - 3
+                                                        lonDataIntegerLen = If(lonSetTarget(k + 1) = 0, lonLineOrderDatas + 1, lonSetTarget(k + 1)) - lonSetTarget(k) - 3
                                                         If lonDataIntegerLen >= 1 Then
                                                             ReDim bytWork(lonDataIntegerLen - 1)
 

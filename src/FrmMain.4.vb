@@ -254,8 +254,8 @@ Partial Public Class FrmMain
         ' An empty path returns and leaves the previous image in place.
         If Len(strFilename) = 0 Then Exit Sub
         PictureBox6.SizeMode = PictureBoxSizeMode.AutoSize
-        ' FileMode.Open throws if the file no longer exists. As in DispOneImagePic2, the box gets its own
-        ' copy of the image, and the copy it replaces is released.
+        ' FileMode.Open throws if the file no longer exists. As in DispOneImagePic2, the box gets its
+        ' own copy of the image, and the copy it replaces is released.
         Dim stream1 As New FileStream(strFilename, FileMode.Open)
         Try
             Using objLoaded As Image = Image.FromStream(stream1)

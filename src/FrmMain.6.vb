@@ -27,8 +27,8 @@ Partial Public Class FrmMain
         ' Appending "" turns a Nothing text into an empty string; the name line is printed only
         ' when there is some text.
         If Len(TextBox4.Text & "") >= 1 Then
-            Using fntName As New Font("ＭＳ Ｐゴシック", 12)
-                g.DrawString("患者名：　" & TextBox4.Text & "　様", fntName, Brushes.Black, 15, 12)
+            Using MyNameFont As New Font("ＭＳ Ｐゴシック", 12)
+                g.DrawString("患者名：　" & TextBox4.Text & "　様", MyNameFont, Brushes.Black, 15, 12)
             End Using
         End If
         ' Only "02", "03" and "08" are recognised; any other value, including "2" without the

@@ -10,7 +10,7 @@ Partial Public Class FrmMain
         Dim lonPatBirth(2) As Integer
         Dim lonPatSex(2) As Integer
         Dim lonPatAge(2) As Integer
-        Dim lonSetTarget(20) As Short
+        Dim lonEscPos(20) As Short
         Dim strInstance(10) As String
         Dim lonImageHeight As Integer
         Dim lonImageWidth As Integer
@@ -23,7 +23,7 @@ Partial Public Class FrmMain
         Dim bytPutData As Byte()
         Dim intPointer As Integer
         Dim intTag As Short
-        Dim intHex4Digits As Short
+        Dim intSecondByte As Short
         Dim lonPaddingByte As Long
         Dim WL As Long
         Dim WW As Long
@@ -36,14 +36,14 @@ Partial Public Class FrmMain
         Dim sngRescaleSlope As Single
         Dim intImage2 As Integer
         Dim strWork As String
-        Dim strVR As String
+        Dim strJisHex As String
         Dim strResult As String
-        Dim strLineOrderData As String
+        Dim strElementValue As String
         Dim strDebugLine As String
         Dim strPhotometric As String
         Dim strPlanar As String
         Dim strBitsAllocated As String
-        Dim lonLineOrderDatas As Integer
+        Dim lonElementLength As Integer
         Dim lonDataCnt As Short
         Dim lonDataIntegerLen As Short
         Dim j As Short, k As Short
@@ -51,7 +51,7 @@ Partial Public Class FrmMain
         Dim intI As Integer, intJ As Integer
         Dim Pcn As Integer
         Dim M As Integer
-        Dim subrtnSpacingBetweenSlices1 As Integer
+        Dim lonPlaneSize As Integer
 
         strBMPFileName = pstrFileName
         strBMPFileName = strBMPFileName.Replace(".dcm", ".bmp")
@@ -112,15 +112,15 @@ Partial Public Class FrmMain
 
                 strResult = GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2)
                 strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":"
-                lonLineOrderDatas = 0
+                lonElementLength = 0
 
-                intPointer = intPointer + 2 + 2 + 4 + lonLineOrderDatas
+                intPointer = intPointer + 2 + 2 + 4 + lonElementLength
 
             Else
                 strResult = GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2)
 
                 If strResult = "7FE00010" Then
-                    strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonLineOrderDatas & "  ppoint:" & intPointer + 8
+                    strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonElementLength & "  ppoint:" & intPointer + 8
                     lonDataPt = intPointer + 8
                     If Chr(TmpBuf(4)) & Chr(TmpBuf(3)) = "OW" Or Chr(TmpBuf(4)) & Chr(TmpBuf(3)) = "OB" Then lonDataPt = lonDataPt + 4
                     Exit For
@@ -128,7 +128,7 @@ Partial Public Class FrmMain
 
                 Select Case Chr(TmpBuf(4)) & Chr(TmpBuf(3))
                     Case "AE", "AS", "CS", "DA", "DS", "DT", "IS", "LO", "LT", "OF", "PN", "SH", "ST", "TM", "UI", "UT", "UL", "US", "AT", "FL", "FD", "SL", "SS"
-                        lonLineOrderDatas = TmpBuf(1) * 256L + TmpBuf(2)
+                        lonElementLength = TmpBuf(1) * 256L + TmpBuf(2)
                     Case "OW", "OB", "SQ", "UN"
 
                         If intPointer + 12 > UBound(bytPointer) Then GoTo EXIT_SUB
@@ -139,60 +139,60 @@ Partial Public Class FrmMain
                         TmpBuf(8) = bytPointer(intPointer + 9)
 
                         If TmpBuf(5) = 255 And TmpBuf(6) = 255 And TmpBuf(7) = 255 And TmpBuf(8) = 255 Then
-                            lonLineOrderDatas = 0
-                            intPointer = intPointer + 2 + 2 + 4 + lonLineOrderDatas
+                            lonElementLength = 0
+                            intPointer = intPointer + 2 + 2 + 4 + lonElementLength
                         Else
-                            lonLineOrderDatas = CInt(Math.Min(TmpBuf(5) * 256L * 256L * 256L + TmpBuf(6) * 256L * 256L + TmpBuf(7) * 256L + TmpBuf(8), CLng(bytPointer.Length)))
+                            lonElementLength = CInt(Math.Min(TmpBuf(5) * 256L * 256L * 256L + TmpBuf(6) * 256L * 256L + TmpBuf(7) * 256L + TmpBuf(8), CLng(bytPointer.Length)))
                             intPointer = intPointer + 2 + 2
                         End If
 
                     Case Else
-                        lonLineOrderDatas = CInt(Math.Min(TmpBuf(1) * 256L * 256L * 256L + TmpBuf(2) * 256L * 256L + TmpBuf(3) * 256L + TmpBuf(4), CLng(bytPointer.Length)))
+                        lonElementLength = CInt(Math.Min(TmpBuf(1) * 256L * 256L * 256L + TmpBuf(2) * 256L * 256L + TmpBuf(3) * 256L + TmpBuf(4), CLng(bytPointer.Length)))
                 End Select
 
                 If strResult = "49444D43" Then
                     intPointer = intPointer + 2 + 2
                 Else
-                    If lonLineOrderDatas = 0 Or lonLineOrderDatas > 100 Then
-                        strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonLineOrderDatas
+                    If lonElementLength = 0 Or lonElementLength > 100 Then
+                        strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonElementLength
                     Else
 
-                        If intPointer + 8 + lonLineOrderDatas > UBound(bytPointer) Then GoTo EXIT_SUB
+                        If intPointer + 8 + lonElementLength > UBound(bytPointer) Then GoTo EXIT_SUB
 
                         Select Case GetVR(strResult)
                             Case "US", "UL"
-                                ReDim bytWork(lonLineOrderDatas - 1)
-                                For intI = 0 To lonLineOrderDatas - 1
+                                ReDim bytWork(lonElementLength - 1)
+                                For intI = 0 To lonElementLength - 1
                                     bytWork(intI) = bytPointer(intPointer + 9 + intI)
                                 Next intI
-                                strLineOrderData = GetNum(bytWork)
+                                strElementValue = GetNum(bytWork)
                             Case Else
                                 Select Case strResult
                                     Case "00100010", "00080080", "00080081", "00081030", "00081040", "00181030"
-                                        ReDim bytData(lonLineOrderDatas)
-                                        For intI = 1 To lonLineOrderDatas
+                                        ReDim bytData(lonElementLength)
+                                        For intI = 1 To lonElementLength
                                             bytData(intI) = bytPointer(intPointer + 8 + intI)
                                         Next intI
 
                                         For k = 1 To 20
-                                            lonSetTarget(k) = 0
+                                            lonEscPos(k) = 0
                                         Next k
 
                                         lonDataCnt = 1
-                                        For k = 1 To lonLineOrderDatas
+                                        For k = 1 To lonElementLength
                                             If bytData(k) = &H1B And lonDataCnt < 20 Then
                                                 Debug.Print(k & ":1B")
-                                                lonSetTarget(lonDataCnt) = k
-                                                Debug.Print(lonDataCnt & ": " & lonSetTarget(lonDataCnt))
+                                                lonEscPos(lonDataCnt) = k
+                                                Debug.Print(lonDataCnt & ": " & lonEscPos(lonDataCnt))
                                                 lonDataCnt = lonDataCnt + 1
                                             End If
                                         Next k
 
                                         strWork = ""
-                                        If lonSetTarget(1) = 0 Then
-                                            strVR = ""
+                                        If lonEscPos(1) = 0 Then
+                                            strJisHex = ""
                                             j = 1
-                                            lonDataIntegerLen = lonLineOrderDatas
+                                            lonDataIntegerLen = lonElementLength
 
                                             If lonDataIntegerLen >= 1 Then
                                                 ReDim bytWork(lonDataIntegerLen - 1)
@@ -205,11 +205,11 @@ Partial Public Class FrmMain
                                             End If
                                         End If
 
-                                        If lonSetTarget(1) >= 2 Then
+                                        If lonEscPos(1) >= 2 Then
 
-                                            strVR = ""
+                                            strJisHex = ""
                                             j = 1
-                                            lonDataIntegerLen = lonSetTarget(1) - 1
+                                            lonDataIntegerLen = lonEscPos(1) - 1
 
                                             If lonDataIntegerLen >= 1 Then
                                                 ReDim bytWork(lonDataIntegerLen - 1)
@@ -225,21 +225,21 @@ Partial Public Class FrmMain
 
                                         For k = 1 To 20
 
-                                            If lonSetTarget(k) <> 0 And lonSetTarget(k) < lonLineOrderDatas Then
-                                                Select Case bytData(lonSetTarget(k) + 1)
+                                            If lonEscPos(k) <> 0 And lonEscPos(k) < lonElementLength Then
+                                                Select Case bytData(lonEscPos(k) + 1)
                                                     Case &H24
-                                                        strVR = ""
-                                                        j = lonSetTarget(k) + 3
-                                                        lonDataIntegerLen = lonSetTarget(k + 1) - 1
+                                                        strJisHex = ""
+                                                        j = lonEscPos(k) + 3
+                                                        lonDataIntegerLen = lonEscPos(k + 1) - 1
                                                         For intPos = j To lonDataIntegerLen
-                                                            strVR = strVR & GetRightString("00" & Hex(bytData(intPos)), 2)
+                                                            strJisHex = strJisHex & GetRightString("00" & Hex(bytData(intPos)), 2)
                                                         Next intPos
-                                                        strWork = strWork & " " & A2K(strVR, "J")
+                                                        strWork = strWork & " " & A2K(strJisHex, "J")
 
                                                     Case &H28, &H29
-                                                        strVR = ""
-                                                        j = lonSetTarget(k) + 3
-                                                        lonDataIntegerLen = If(lonSetTarget(k + 1) = 0, lonLineOrderDatas + 1, lonSetTarget(k + 1)) - lonSetTarget(k) - 3
+                                                        strJisHex = ""
+                                                        j = lonEscPos(k) + 3
+                                                        lonDataIntegerLen = If(lonEscPos(k + 1) = 0, lonElementLength + 1, lonEscPos(k + 1)) - lonEscPos(k) - 3
                                                         If lonDataIntegerLen >= 1 Then
                                                             ReDim bytWork(lonDataIntegerLen - 1)
 
@@ -258,16 +258,16 @@ Partial Public Class FrmMain
 
                                         strWork = Replace(strWork, "=", " ")
                                         strWork = Replace(strWork, "^", " ")
-                                        strLineOrderData = LTrim(strWork)
+                                        strElementValue = LTrim(strWork)
 
 
                                     Case Else
 
-                                        ReDim bytWork(lonLineOrderDatas - 1)
-                                        For intI = 0 To lonLineOrderDatas - 1
+                                        ReDim bytWork(lonElementLength - 1)
+                                        For intI = 0 To lonElementLength - 1
                                             bytWork(intI) = bytPointer(intPointer + 9 + intI)
                                         Next intI
-                                        strLineOrderData = GetString(bytWork, 1)
+                                        strElementValue = GetString(bytWork, 1)
 
                                 End Select
 
@@ -275,59 +275,59 @@ Partial Public Class FrmMain
 
 
                         If intTag <= 196 And gintImageCnt <= 1200 Then
-                            gstrPatZoku(gintImageCnt, intTag + 4) = "(" & strResult & ") " & strLineOrderData
+                            gstrPatZoku(gintImageCnt, intTag + 4) = "(" & strResult & ") " & strElementValue
                         End If
 
-                        strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonLineOrderDatas & ":" & strLineOrderData
+                        strDebugLine = "(" & GetRightString("00" & Hex(bytPointer(intPointer + 2)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 1)), 2) & "," & GetRightString("00" & Hex(bytPointer(intPointer + 4)), 2) & GetRightString("00" & Hex(bytPointer(intPointer + 3)), 2) & "):" & GetVR(strResult) & ":" & lonElementLength & ":" & strElementValue
 
                         Select Case strResult
                             Case "00080020"
-                                strInstance(1) = Trim(strLineOrderData)
+                                strInstance(1) = Trim(strElementValue)
                             Case "00100010"
                                 lonPatName(1) = intPointer
-                                lonPatName(2) = lonLineOrderDatas
-                                strInstance(2) = Trim(strLineOrderData)
+                                lonPatName(2) = lonElementLength
+                                strInstance(2) = Trim(strElementValue)
                             Case "00100020"
                                 lonPatID(1) = intPointer
-                                lonPatID(2) = lonLineOrderDatas
+                                lonPatID(2) = lonElementLength
                             Case "00100030"
                                 lonPatBirth(1) = intPointer
-                                lonPatBirth(2) = lonLineOrderDatas
+                                lonPatBirth(2) = lonElementLength
                             Case "00100040"
                                 lonPatSex(1) = intPointer
-                                lonPatSex(2) = lonLineOrderDatas
+                                lonPatSex(2) = lonElementLength
                             Case "00101010"
                                 lonPatAge(1) = intPointer
-                                lonPatAge(2) = lonLineOrderDatas
+                                lonPatAge(2) = lonElementLength
 
                             Case "00280011"
-                                lonImageWidth = Val(strLineOrderData)
+                                lonImageWidth = Val(strElementValue)
 
                             Case "00280010"
-                                lonImageHeight = Val(strLineOrderData)
+                                lonImageHeight = Val(strElementValue)
 
                             Case "00280004"
-                                strPhotometric = Trim(strLineOrderData)
+                                strPhotometric = Trim(strElementValue)
 
                             Case "00280006"
-                                strPlanar = Trim(strLineOrderData)
+                                strPlanar = Trim(strElementValue)
 
                             Case "00280100"
-                                strBitsAllocated = strLineOrderData
+                                strBitsAllocated = strElementValue
 
                             Case "00281050"
-                                WL = CLng(Val(strLineOrderData))
+                                WL = CLng(Val(strElementValue))
                             Case "00281051"
-                                WW = CLng(Val(strLineOrderData))
+                                WW = CLng(Val(strElementValue))
                             Case "00281052"
-                                lonRescaleIntercept = CLng(Val(strLineOrderData))
+                                lonRescaleIntercept = CLng(Val(strElementValue))
                             Case "00281053"
-                                sngRescaleSlope = CSng(Val(strLineOrderData))
+                                sngRescaleSlope = CSng(Val(strElementValue))
                         End Select
 
                     End If
 
-                    intPointer = intPointer + 2 + 2 + 4 + lonLineOrderDatas
+                    intPointer = intPointer + 2 + 2 + 4 + lonElementLength
                 End If
 
             End If
@@ -355,9 +355,9 @@ Partial Public Class FrmMain
 
         ch1 = BmpHeader(4)
         ch2 = BmpHeader(5)
-        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
+        intSecondByte = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
 
-        BmpHeader(3) = intHex4Digits
+        BmpHeader(3) = intSecondByte
         BmpHeader(2) = lonBMP Mod 256
 
         BmpHeader(6) = 0
@@ -395,8 +395,8 @@ Partial Public Class FrmMain
         BmpHeader(36) = Int(lonBMP / 256 / 256 - BmpHeader(37) * 256)
         ch1 = BmpHeader(36)
         ch2 = BmpHeader(37)
-        intHex4Digits = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
-        BmpHeader(35) = intHex4Digits
+        intSecondByte = (lonBMP - (ch2 * 256 * 256 * 256) - (ch1 * 256 * 256)) \ 256
+        BmpHeader(35) = intSecondByte
         BmpHeader(34) = lonBMP Mod 256
         BmpHeader(38) = 0
         BmpHeader(39) = 0
@@ -438,10 +438,10 @@ Partial Public Class FrmMain
 
                             Pcn = lonDataPt + intJ + (intI - 1) * lonImageWidth
 
-                            subrtnSpacingBetweenSlices1 = lonImageWidth * lonImageHeight
+                            lonPlaneSize = lonImageWidth * lonImageHeight
 
-                            bytPutData(M + 1) = bytPointer(Pcn + subrtnSpacingBetweenSlices1 * 2)
-                            bytPutData(M + 2) = bytPointer(Pcn + subrtnSpacingBetweenSlices1)
+                            bytPutData(M + 1) = bytPointer(Pcn + lonPlaneSize * 2)
+                            bytPutData(M + 2) = bytPointer(Pcn + lonPlaneSize)
                             bytPutData(M + 3) = bytPointer(Pcn)
 
                         Next intJ

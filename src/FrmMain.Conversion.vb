@@ -34,7 +34,6 @@ Partial Public Class FrmMain
         Dim lonPixelValue As Long
         Dim lonRescaleIntercept As Long
         Dim sngRescaleSlope As Single
-        Dim intImage2 As Integer
         Dim strWork As String
         Dim strJisHex As String
         Dim strResult As String
@@ -557,16 +556,14 @@ Partial Public Class FrmMain
                         lonPixelValue = 255
                     End If
 
-                    intImage2 = lonPixelValue
-
                     If gstrLicense = "00" And intI > lonImageHeight / 2 - 20 And intI < lonImageHeight / 2 + 20 Then
                         bytPutData(M + 1) = 255
                         bytPutData(M + 2) = 255
                         bytPutData(M + 3) = 255
                     Else
-                        bytPutData(M + 1) = intImage2
-                        bytPutData(M + 2) = intImage2
-                        bytPutData(M + 3) = intImage2
+                        bytPutData(M + 1) = lonPixelValue
+                        bytPutData(M + 2) = lonPixelValue
+                        bytPutData(M + 3) = lonPixelValue
                     End If
                 Next intJ
             Next intI

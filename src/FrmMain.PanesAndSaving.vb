@@ -472,8 +472,8 @@ Partial Public Class FrmMain
             ' Dividing by the fit ratio maps the click to source pixels. Example: a ratio of 0.5
             ' and a click at (100, 80) give (200, 160), so the crop is (-56, -96, 512, 512). Parts
             ' outside the image stay transparent in the new bitmap.
-            Xpos2 = CType(e.X / gsngRatioP3, Single)
-            Ypos2 = CType(e.Y / gsngRatioP3, Single)
+            Xpos2 = e.X / gsngRatioP3
+            Ypos2 = e.Y / gsngRatioP3
             PictureBox9.Visible = True
             ' Offsetting by 256, half of 512, centres the magnifier on the cursor.
             PictureBox9.Top = PictureBox3.Top + e.Y - 256
@@ -497,8 +497,8 @@ Partial Public Class FrmMain
         Else
             ' Otherwise a region selection starts here. The start is stored in source pixels and
             ' the matching MouseUp supplies the end.
-            gintXposStart = CType(e.X / gsngRatioP3, Single)
-            gintYposStart = CType(e.Y / gsngRatioP3, Single)
+            gintXposStart = e.X / gsngRatioP3
+            gintYposStart = e.Y / gsngRatioP3
         End If
 
     End Sub
@@ -516,8 +516,8 @@ Partial Public Class FrmMain
         If RadioButton1.Checked = True Then
             PictureBox9.Visible = False
         Else
-            gintXposEnd = CType(e.X / gsngRatioP3, Single)
-            gintYposEnd = CType(e.Y / gsngRatioP3, Single)
+            gintXposEnd = e.X / gsngRatioP3
+            gintYposEnd = e.Y / gsngRatioP3
             Call DrawSquerePrintImage("Pic03")
         End If
     End Sub
@@ -546,8 +546,8 @@ Partial Public Class FrmMain
             Dim bmpTemp As Bitmap
             Dim gra2 As Graphics
             Dim Xpos2, Ypos2 As Integer
-            Xpos2 = CType(e.X / gsngRatioP4, Single)
-            Ypos2 = CType(e.Y / gsngRatioP4, Single)
+            Xpos2 = e.X / gsngRatioP4
+            Ypos2 = e.Y / gsngRatioP4
             PictureBox9.Visible = True
             PictureBox9.Top = PictureBox4.Top + e.Y - 256
             PictureBox9.Left = PictureBox4.Left + e.X - 256
@@ -566,8 +566,8 @@ Partial Public Class FrmMain
             bmpTemp.Dispose()
             gra2.Dispose()
         Else
-            gintXposStart = CType(e.X / gsngRatioP4, Single)
-            gintYposStart = CType(e.Y / gsngRatioP4, Single)
+            gintXposStart = e.X / gsngRatioP4
+            gintYposStart = e.Y / gsngRatioP4
         End If
     End Sub
 
@@ -580,8 +580,8 @@ Partial Public Class FrmMain
         If RadioButton1.Checked = True Then
             PictureBox9.Visible = False
         Else
-            gintXposEnd = CType(e.X / gsngRatioP4, Single)
-            gintYposEnd = CType(e.Y / gsngRatioP4, Single)
+            gintXposEnd = e.X / gsngRatioP4
+            gintYposEnd = e.Y / gsngRatioP4
             Call DrawSquerePrintImage("Pic04")
         End If
     End Sub
@@ -609,8 +609,8 @@ Partial Public Class FrmMain
             Dim bmpTemp As Bitmap
             Dim gra2 As Graphics
             Dim Xpos2, Ypos2 As Integer
-            Xpos2 = CType(e.X / gsngRatioP5, Single)
-            Ypos2 = CType(e.Y / gsngRatioP5, Single)
+            Xpos2 = e.X / gsngRatioP5
+            Ypos2 = e.Y / gsngRatioP5
             PictureBox9.Visible = True
             PictureBox9.Top = PictureBox5.Top + e.Y - 256
             PictureBox9.Left = PictureBox5.Left + e.X - 256
@@ -628,8 +628,8 @@ Partial Public Class FrmMain
             bmpTemp.Dispose()
             gra2.Dispose()
         Else
-            gintXposStart = CType(e.X / gsngRatioP5, Single)
-            gintYposStart = CType(e.Y / gsngRatioP5, Single)
+            gintXposStart = e.X / gsngRatioP5
+            gintYposStart = e.Y / gsngRatioP5
         End If
     End Sub
 
@@ -642,8 +642,8 @@ Partial Public Class FrmMain
         If RadioButton1.Checked = True Then
             PictureBox9.Visible = False
         Else
-            gintXposEnd = CType(e.X / gsngRatioP5, Single)
-            gintYposEnd = CType(e.Y / gsngRatioP5, Single)
+            gintXposEnd = e.X / gsngRatioP5
+            gintYposEnd = e.Y / gsngRatioP5
             Call DrawSquerePrintImage("Pic05")
         End If
     End Sub

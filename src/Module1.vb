@@ -72,7 +72,7 @@ Module Module1
     Public Function GetVR(ByVal strTag As String) As String
         Dim Idx As Integer
         GetVR = "XX"
-        For Idx = 0 To 0 + 2000
+        For Idx = 0 To 2000
             If TagItem(Idx).TagCode = strTag Then
                 GetVR = TagItem(Idx).TagVR
                 Exit For

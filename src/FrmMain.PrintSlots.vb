@@ -31,121 +31,89 @@ Partial Public Class FrmMain
     ''' </summary>
     Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
 
-        Dim pb10 As PictureBox = Me.PictureBox10
-        If Not pb10.Image Is Nothing Then
+        If Not Me.PictureBox10.Image Is Nothing Then
             ' The image is disposed to release its bitmap now. Setting Image to Nothing afterwards
             ' keeps the box from painting a disposed image and marks it empty.
-            pb10.Image.Dispose()
-            pb10.Image = Nothing
+            Me.PictureBox10.Image.Dispose()
+            Me.PictureBox10.Image = Nothing
         End If
-        pb10 = Nothing
 
-        Dim pb11 As PictureBox = Me.PictureBox11
-        If Not pb11.Image Is Nothing Then
-            pb11.Image.Dispose()
-            pb11.Image = Nothing
+        If Not Me.PictureBox11.Image Is Nothing Then
+            Me.PictureBox11.Image.Dispose()
+            Me.PictureBox11.Image = Nothing
         End If
-        pb11 = Nothing
 
-        Dim pb12 As PictureBox = Me.PictureBox12
-        If Not pb12.Image Is Nothing Then
-            pb12.Image.Dispose()
-            pb12.Image = Nothing
+        If Not Me.PictureBox12.Image Is Nothing Then
+            Me.PictureBox12.Image.Dispose()
+            Me.PictureBox12.Image = Nothing
         End If
-        pb12 = Nothing
 
-        Dim pb13 As PictureBox = Me.PictureBox13
-        If Not pb13.Image Is Nothing Then
-            pb13.Image.Dispose()
-            pb13.Image = Nothing
+        If Not Me.PictureBox13.Image Is Nothing Then
+            Me.PictureBox13.Image.Dispose()
+            Me.PictureBox13.Image = Nothing
         End If
-        pb13 = Nothing
 
-        Dim pb14 As PictureBox = Me.PictureBox14
-        If Not pb14.Image Is Nothing Then
-            pb14.Image.Dispose()
-            pb14.Image = Nothing
+        If Not Me.PictureBox14.Image Is Nothing Then
+            Me.PictureBox14.Image.Dispose()
+            Me.PictureBox14.Image = Nothing
         End If
-        pb14 = Nothing
 
-        Dim pb15 As PictureBox = Me.PictureBox15
-        If Not pb15.Image Is Nothing Then
-            pb15.Image.Dispose()
-            pb15.Image = Nothing
+        If Not Me.PictureBox15.Image Is Nothing Then
+            Me.PictureBox15.Image.Dispose()
+            Me.PictureBox15.Image = Nothing
         End If
-        pb15 = Nothing
 
-        Dim pb16 As PictureBox = Me.PictureBox16
-        If Not pb16.Image Is Nothing Then
-            pb16.Image.Dispose()
-            pb16.Image = Nothing
+        If Not Me.PictureBox16.Image Is Nothing Then
+            Me.PictureBox16.Image.Dispose()
+            Me.PictureBox16.Image = Nothing
         End If
-        pb16 = Nothing
 
-        Dim pb17 As PictureBox = Me.PictureBox17
-        If Not pb17.Image Is Nothing Then
-            pb17.Image.Dispose()
-            pb17.Image = Nothing
+        If Not Me.PictureBox17.Image Is Nothing Then
+            Me.PictureBox17.Image.Dispose()
+            Me.PictureBox17.Image = Nothing
         End If
-        pb17 = Nothing
 
         ' From here on are the slots. An Image of Nothing is what DrawPrintImage treats as a free
         ' slot.
-        Dim pb18 As PictureBox = Me.PictureBox18
-        If Not pb18.Image Is Nothing Then
-            pb18.Image.Dispose()
-            pb18.Image = Nothing
+        If Not Me.PictureBox18.Image Is Nothing Then
+            Me.PictureBox18.Image.Dispose()
+            Me.PictureBox18.Image = Nothing
         End If
-        pb18 = Nothing
 
-        Dim pb19 As PictureBox = Me.PictureBox19
-        If Not pb19.Image Is Nothing Then
-            pb19.Image.Dispose()
-            pb19.Image = Nothing
+        If Not Me.PictureBox19.Image Is Nothing Then
+            Me.PictureBox19.Image.Dispose()
+            Me.PictureBox19.Image = Nothing
         End If
-        pb19 = Nothing
 
-        Dim pb20 As PictureBox = Me.PictureBox20
-        If Not pb20.Image Is Nothing Then
-            pb20.Image.Dispose()
-            pb20.Image = Nothing
+        If Not Me.PictureBox20.Image Is Nothing Then
+            Me.PictureBox20.Image.Dispose()
+            Me.PictureBox20.Image = Nothing
         End If
-        pb20 = Nothing
 
-        Dim pb21 As PictureBox = Me.PictureBox21
-        If Not pb21.Image Is Nothing Then
-            pb21.Image.Dispose()
-            pb21.Image = Nothing
+        If Not Me.PictureBox21.Image Is Nothing Then
+            Me.PictureBox21.Image.Dispose()
+            Me.PictureBox21.Image = Nothing
         End If
-        pb21 = Nothing
 
-        Dim pb22 As PictureBox = Me.PictureBox22
-        If Not pb22.Image Is Nothing Then
-            pb22.Image.Dispose()
-            pb22.Image = Nothing
+        If Not Me.PictureBox22.Image Is Nothing Then
+            Me.PictureBox22.Image.Dispose()
+            Me.PictureBox22.Image = Nothing
         End If
-        pb22 = Nothing
 
-        Dim pb23 As PictureBox = Me.PictureBox23
-        If Not pb23.Image Is Nothing Then
-            pb23.Image.Dispose()
-            pb23.Image = Nothing
+        If Not Me.PictureBox23.Image Is Nothing Then
+            Me.PictureBox23.Image.Dispose()
+            Me.PictureBox23.Image = Nothing
         End If
-        pb23 = Nothing
 
-        Dim pb24 As PictureBox = Me.PictureBox24
-        If Not pb24.Image Is Nothing Then
-            pb24.Image.Dispose()
-            pb24.Image = Nothing
+        If Not Me.PictureBox24.Image Is Nothing Then
+            Me.PictureBox24.Image.Dispose()
+            Me.PictureBox24.Image = Nothing
         End If
-        pb24 = Nothing
 
-        Dim pb25 As PictureBox = Me.PictureBox25
-        If Not pb25.Image Is Nothing Then
-            pb25.Image.Dispose()
-            pb25.Image = Nothing
+        If Not Me.PictureBox25.Image Is Nothing Then
+            Me.PictureBox25.Image.Dispose()
+            Me.PictureBox25.Image = Nothing
         End If
-        pb25 = Nothing
 
     End Sub
 #End Region

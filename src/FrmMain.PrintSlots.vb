@@ -493,7 +493,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox10
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox10.Width
         intTI_H = PictureBox10.Height
 
@@ -567,7 +567,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox11
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox11.Width
         intTI_H = PictureBox11.Height
 
@@ -630,7 +630,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox12
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox12.Width
         intTI_H = PictureBox12.Height
 
@@ -693,7 +693,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox13
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox13.Width
         intTI_H = PictureBox13.Height
 
@@ -756,7 +756,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox14
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox14.Width
         intTI_H = PictureBox14.Height
 
@@ -819,7 +819,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox15
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox15.Width
         intTI_H = PictureBox15.Height
 
@@ -882,7 +882,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox16
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox16.Width
         intTI_H = PictureBox16.Height
 
@@ -945,7 +945,7 @@ Partial Public Class FrmMain
         'PictureBox1の設定
         pbT = Me.PictureBox17
 
-        '现在の大きさの取得
+        '現在の大きさの取得
         intTI_W = PictureBox17.Width
         intTI_H = PictureBox17.Height
 

@@ -249,13 +249,13 @@ Partial Public Class FrmMain
             Case ".jpg", ".JPG", ".bmp", ".BMP", ".png", ".PNG", ".dcm", ".DCM"
                 strTemp = files(0)
                 '格納フォルダ名を抽出
-                Dim intLast As String() = strTemp.Split("\"c, "/"c)
+                Dim strDirPath As String() = strTemp.Split("\"c, "/"c)
                 ' Rebuilds the folder path without the file name and keeps the trailing backslash,
                 ' so it can be compared with the working folder string.
-                If intLast.GetLowerBound(0) < intLast.GetUpperBound(0) Then
-                    For i = intLast.GetLowerBound(0) To intLast.GetUpperBound(0) - 1
-                        Debug.WriteLine(intLast(i))
-                        strFolder = strFolder & intLast(i) & "\"
+                If strDirPath.GetLowerBound(0) < strDirPath.GetUpperBound(0) Then
+                    For i = strDirPath.GetLowerBound(0) To strDirPath.GetUpperBound(0) - 1
+                        Debug.WriteLine(strDirPath(i))
+                        strFolder = strFolder & strDirPath(i) & "\"
                     Next
                 End If
 

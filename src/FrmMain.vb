@@ -282,13 +282,13 @@ Partial Public Class FrmMain
         TextBox2.Text = intImgCnt
 
         Dim intCounter As Integer
-        Dim intTest As Integer
+        Dim intTopNo As Integer
 
         intCounter = 1
 
         ' This is 1 when at least one image was found. Otherwise it is 0, which no counter value
         ' matches, so nothing is displayed.
-        intTest = Val(TextBox1.Text & "")
+        intTopNo = Val(TextBox1.Text & "")
 
         ' Display reads the working folder, not the import folder. Files appear in the order
         ' GetFiles returns them.
@@ -307,7 +307,7 @@ Partial Public Class FrmMain
                     ' into 1, 3, 4 and 5.
                     Select Case gstrMode
                         Case "11"
-                            If intCounter = intTest Then
+                            If intCounter = intTopNo Then
                                 Call DispOneImagePic2(fileinfo.FullName)
                                 Call DispPic2toPic1(fileinfo.FullName)
                             End If
@@ -315,39 +315,39 @@ Partial Public Class FrmMain
                             ' among images.
                             intCounter = intCounter + 1
                         Case "21"
-                            If intCounter = intTest Then
+                            If intCounter = intTopNo Then
                                 Call DispOneImagePic2(fileinfo.FullName)
                                 Call DispPic2toPic1(fileinfo.FullName)
                             End If
-                            If intCounter = intTest + 1 Then
+                            If intCounter = intTopNo + 1 Then
                                 Call DispOneImagePic6(fileinfo.FullName)
                                 Call DispPic6toPic3(fileinfo.FullName)
                             End If
                             intCounter = intCounter + 1
                         Case "12"
-                            If intCounter = intTest Then
+                            If intCounter = intTopNo Then
                                 Call DispOneImagePic2(fileinfo.FullName)
                                 Call DispPic2toPic1(fileinfo.FullName)
                             End If
-                            If intCounter = intTest + 1 Then
+                            If intCounter = intTopNo + 1 Then
                                 Call DispOneImagePic6(fileinfo.FullName)
                                 Call DispPic6toPic3(fileinfo.FullName)
                             End If
                             intCounter = intCounter + 1
                         Case "22"
-                            If intCounter = intTest Then
+                            If intCounter = intTopNo Then
                                 Call DispOneImagePic2(fileinfo.FullName)
                                 Call DispPic2toPic1(fileinfo.FullName)
                             End If
-                            If intCounter = intTest + 1 Then
+                            If intCounter = intTopNo + 1 Then
                                 Call DispOneImagePic6(fileinfo.FullName)
                                 Call DispPic6toPic3(fileinfo.FullName)
                             End If
-                            If intCounter = intTest + 2 Then
+                            If intCounter = intTopNo + 2 Then
                                 Call DispOneImagePic7(fileinfo.FullName)
                                 Call DispPic7toPic4(fileinfo.FullName)
                             End If
-                            If intCounter = intTest + 3 Then
+                            If intCounter = intTopNo + 3 Then
                                 Call DispOneImagePic8(fileinfo.FullName)
                                 Call DispPic8toPic5(fileinfo.FullName)
                             End If

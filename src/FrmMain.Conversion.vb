@@ -11,7 +11,7 @@ Partial Public Class FrmMain
         Dim lonPatSex(2) As Integer
         Dim lonPatAge(2) As Integer
         Dim lonEscPos(20) As Short
-        Dim strInstance(10) As String
+        Dim strItem(10) As String
         Dim lonImageHeight As Integer
         Dim lonImageWidth As Integer
         Dim strBMPFileName As String
@@ -93,8 +93,8 @@ Partial Public Class FrmMain
         lonRescaleIntercept = 0
         sngRescaleSlope = 1
 
-        strInstance(1) = ""
-        strInstance(2) = ""
+        strItem(1) = ""
+        strItem(2) = ""
 
         intPointer = -1
 
@@ -281,11 +281,11 @@ Partial Public Class FrmMain
 
                         Select Case strResult
                             Case "00080020"
-                                strInstance(1) = Trim(strElementValue)
+                                strItem(1) = Trim(strElementValue)
                             Case "00100010"
                                 lonPatName(1) = intPointer
                                 lonPatName(2) = lonElementLength
-                                strInstance(2) = Trim(strElementValue)
+                                strItem(2) = Trim(strElementValue)
                             Case "00100020"
                                 lonPatID(1) = intPointer
                                 lonPatID(2) = lonElementLength
@@ -335,8 +335,8 @@ Partial Public Class FrmMain
 
         If gintImageCnt <= 1200 Then
             gstrPatZoku(gintImageCnt, 1) = IO.Path.GetFullPath(strBMPFileName)
-            gstrPatZoku(gintImageCnt, 2) = strInstance(1)
-            gstrPatZoku(gintImageCnt, 3) = strInstance(2)
+            gstrPatZoku(gintImageCnt, 2) = strItem(1)
+            gstrPatZoku(gintImageCnt, 3) = strItem(2)
         End If
         Debug.Print("lWL=" & WL & "  lWW=" & WW)
 

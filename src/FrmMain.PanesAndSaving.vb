@@ -309,7 +309,7 @@ Partial Public Class FrmMain
         Dim lngHorzPic6 As Long
         Dim lngVertPic6 As Long
         Dim sngRatio As Single
-        Dim sngRatioP6 As Single
+        Dim sngRatioH6 As Single
         Dim sngRatioV6 As Single
 
         If PictureBox6.Image Is Nothing Then
@@ -322,14 +322,14 @@ Partial Public Class FrmMain
             lngHorzPic6 = PictureBox6.Width
             lngVertPic6 = PictureBox6.Height
 
-            sngRatioP6 = CType(lngHorzBase, Single) / CType(lngHorzPic6, Single)
+            sngRatioH6 = CType(lngHorzBase, Single) / CType(lngHorzPic6, Single)
             sngRatioV6 = CType(lngVertBase, Single) / CType(lngVertPic6, Single)
 
             ' The smaller of the two ratios makes the whole image fit. Example: a 400 x 300 pane
             ' and an 800 x 400 image give 0.5 and 0.75, so 0.5 is used and the image is drawn at
             ' 400 x 200.
-            sngRatio = sngRatioP6
-            If sngRatioP6 >= sngRatioV6 Then
+            sngRatio = sngRatioH6
+            If sngRatioH6 >= sngRatioV6 Then
                 sngRatio = sngRatioV6
             End If
             ' This is kept so the mouse handlers can turn pane coordinates back into source
@@ -368,7 +368,7 @@ Partial Public Class FrmMain
         Dim lngHorzPic7 As Long
         Dim lngVertPic7 As Long
         Dim sngRatio As Single
-        Dim sngRatioP7 As Single
+        Dim sngRatioH7 As Single
         Dim sngRatioV7 As Single
 
         If PictureBox7.Image Is Nothing Then
@@ -381,11 +381,11 @@ Partial Public Class FrmMain
             lngHorzPic7 = PictureBox7.Width
             lngVertPic7 = PictureBox7.Height
 
-            sngRatioP7 = CType(lngHorzBase, Single) / CType(lngHorzPic7, Single)
+            sngRatioH7 = CType(lngHorzBase, Single) / CType(lngHorzPic7, Single)
             sngRatioV7 = CType(lngVertBase, Single) / CType(lngVertPic7, Single)
 
-            sngRatio = sngRatioP7
-            If sngRatioP7 >= sngRatioV7 Then
+            sngRatio = sngRatioH7
+            If sngRatioH7 >= sngRatioV7 Then
                 sngRatio = sngRatioV7
             End If
             gsngRatioP4 = sngRatio
@@ -416,7 +416,7 @@ Partial Public Class FrmMain
         Dim lngHorzPic8 As Long
         Dim lngVertPic8 As Long
         Dim sngRatio As Single
-        Dim sngRatioP8 As Single
+        Dim sngRatioH8 As Single
         Dim sngRatioV8 As Single
 
         If PictureBox8.Image Is Nothing Then
@@ -429,11 +429,11 @@ Partial Public Class FrmMain
             lngHorzPic8 = PictureBox8.Width
             lngVertPic8 = PictureBox8.Height
 
-            sngRatioP8 = CType(lngHorzBase, Single) / CType(lngHorzPic8, Single)
+            sngRatioH8 = CType(lngHorzBase, Single) / CType(lngHorzPic8, Single)
             sngRatioV8 = CType(lngVertBase, Single) / CType(lngVertPic8, Single)
 
-            sngRatio = sngRatioP8
-            If sngRatioP8 >= sngRatioV8 Then
+            sngRatio = sngRatioH8
+            If sngRatioH8 >= sngRatioV8 Then
                 sngRatio = sngRatioV8
             End If
             gsngRatioP5 = sngRatio
